@@ -1,0 +1,29 @@
+Imports Autodesk.AutoCAD.Runtime
+Imports Autodesk.AutoCAD.ApplicationServices
+
+Public Class ClassMEMORIAL
+    Implements IExtensionApplication
+
+
+    Public Sub New()
+
+    End Sub
+
+    Private Sub Initialize() Implements IExtensionApplication.Initialize
+    End Sub
+
+    Private Sub Terminate() Implements IExtensionApplication.Terminate
+    End Sub
+
+    <CommandMethod("MEMORIALGERAL")> _
+    Public Sub NewCmd1()
+
+        Dim FORMPRINCIPAL As New FormMEMORIAL
+        ' ShowModalDialog parents the form to AutoCAD's main window and blocks this command until
+        ' the form closes.
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(FORMPRINCIPAL)
+
+    End Sub
+
+
+End Class
