@@ -192,7 +192,7 @@ Partial Public Class FormMEMORIAL
         K_MGEREG.SetValue("VSXFATORK", XFATORK, RegistryValueKind.String)
         K_MGEREG.SetValue("VSXCONVER", XCONVER, RegistryValueKind.String)
         K_MGEREG.SetValue("VSXDATUM", XDATUM, RegistryValueKind.String)
-        K_MGEREG.SetValue("VSXIDATUM", IDATUM, RegistryValueKind.String)
+        K_MGEREG.SetValue("VSXIDATUM", CStr(IDATUM), RegistryValueKind.String)
         K_MGEREG.SetValue("VSXFLAGC", XFLAGC, RegistryValueKind.String)
         K_MGEREG.SetValue("VSXFLAGV", XFLAGV, RegistryValueKind.String)
         K_MGEREG.SetValue("VSXNCDA", NCDA, RegistryValueKind.DWord)
