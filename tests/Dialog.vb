@@ -21,7 +21,8 @@ Public Class Dialog
 
     Private ReadOnly steps As New Queue(Of Action(Of Form))
     Private failure As Exception
-    Private busy, closing As Boolean
+    Private busy, closing, answering As Boolean
+    Private ReadOnly answered As New HashSet(Of Form)
 
     ''' <summary>The working folder that the installer's stand-in is given.</summary>
     Public Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "memorial-tests") & Path.DirectorySeparatorChar
@@ -62,21 +63,31 @@ Public Class Dialog
         Catch ex As Exception
             If failure Is Nothing Then failure = ex
         Finally
+            If Form IsNot Nothing Then Form.Dispose()
             timer.Dispose()
             RemoveHandler Application.ThreadException, onError
         End Try
     End Sub
 
+    ' Mono fires no tick while the last one runs, so a tick only posts its work, which may then
+    ' open a modal window of its own while the ticks go on.
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
+        Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso Not answered.Contains(f)).ToList()
         Dim box As Form = open.FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
         If box IsNot Nothing Then
-            AnswerMessage(box)
+            answered.Add(box)
+            Messages.Add(PrivateField(box, "msgbox_text"))
+            Dim buttons As Button() = PrivateField(box, "buttons")
+            Dim chosen As Button = buttons.FirstOrDefault(Function(b) b IsNot Nothing AndAlso b.DialogResult = Answer)
+            If chosen Is Nothing Then chosen = buttons.First(Function(b) b IsNot Nothing)
+            box.BeginInvoke(New Action(AddressOf chosen.PerformClick))
             Return
         End If
         For Each dialog As FileDialog In FileDialogs(open)
-            If open.Contains(FileDialogField(dialog, "fileNameComboBox").FindForm()) Then
-                AnswerFile(dialog)
+            Dim window As Form = FileDialogField(dialog, "fileNameComboBox").FindForm()
+            If open.Contains(window) AndAlso Not answering Then
+                answering = True
+                window.BeginInvoke(New Action(Sub() AnswerFile(dialog)))
                 Return
             End If
         Next
@@ -84,6 +95,10 @@ Public Class Dialog
         If Form Is Nothing Then Form = open.FirstOrDefault(Function(f) f.GetType().Namespace <> "System.Windows.Forms")
         If Form Is Nothing OrElse Form.IsDisposed OrElse Not Form.Visible Then Return
         busy = True
+        Form.BeginInvoke(New Action(AddressOf NextStep))
+    End Sub
+
+    Private Sub NextStep()
         Try
             If steps.Count > 0 Then
                 steps.Dequeue()(Form)
@@ -98,14 +113,6 @@ Public Class Dialog
         Finally
             busy = False
         End Try
-    End Sub
-
-    Private Sub AnswerMessage(ByVal box As Form)
-        Messages.Add(PrivateField(box, "msgbox_text"))
-        Dim buttons As Button() = PrivateField(box, "buttons")
-        Dim chosen As Button = buttons.FirstOrDefault(Function(b) b IsNot Nothing AndAlso b.DialogResult = Answer)
-        If chosen Is Nothing Then chosen = buttons.First(Function(b) b IsNot Nothing)
-        chosen.PerformClick()
     End Sub
 
     ''' <summary>The file dialogs that the open forms hold.</summary>
@@ -127,12 +134,16 @@ Public Class Dialog
     Private Sub AnswerFile(ByVal dialog As FileDialog)
         Dim name As String = If(Files.Count > 0, Files.Dequeue(), Nothing)
         Messages.Add("[file] " & If(name, "cancel"))
-        If name Is Nothing Then
-            CType(FileDialogField(dialog, "cancelButton"), Button).PerformClick()
-        Else
-            FileDialogField(dialog, "fileNameComboBox").Text = name
-            CType(FileDialogField(dialog, "openSaveButton"), Button).PerformClick()
-        End If
+        Try
+            If name Is Nothing Then
+                CType(FileDialogField(dialog, "cancelButton"), Button).PerformClick()
+            Else
+                FileDialogField(dialog, "fileNameComboBox").Text = name
+                CType(FileDialogField(dialog, "openSaveButton"), Button).PerformClick()
+            End If
+        Finally
+            answering = False
+        End Try
     End Sub
 
     ''' <summary>A field that no control shows, read as the code holds it.</summary>

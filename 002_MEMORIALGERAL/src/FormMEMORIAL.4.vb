@@ -380,7 +380,7 @@ Partial Public Class FormMEMORIAL
                 ' The distance is the 17 characters from position 4 of its line.
                 XDISTANCIA(I) = Mid(X23, 4, 17)
                 XRAIO(I) = Mid(X23, 21, 20)
-                XCOMP(I) = Mid(X23, 36)
+                XCOMP(I) = Mid(X23, 41)
                 XAZIMUTE(I) = Mid(X24, 4)
                 XCOORDX(I) = Mid(X25, 4)
                 XCOORDY(I) = Mid(X26, 4)
@@ -436,8 +436,8 @@ Partial Public Class FormMEMORIAL
 
         XCONVER = X55
         XDATUM = X56
-        ' IDATUM, NCDA, NCDD and NCDC are read as integers and used as indexes into the lookup
-        ' lists behind the combo boxes.
+        ' IDATUM, NCDA, NCDD and NCDC are read as integers and index the lookup lists behind the
+        ' combo boxes, XLNCDA one further on, as it starts at -1.
         IDATUM = CInt(X57)
         ComboBox7.Text = XLDATUM(IDATUM)
         XFLAGC = X58
@@ -454,7 +454,7 @@ Partial Public Class FormMEMORIAL
         NCDD = CInt(X62)
         NCDC = CInt(X63)
 
-        ComboBox11.Text = XLNCDA(NCDA)
+        ComboBox11.Text = XLNCDA(NCDA + 1)
         ComboBox8.Text = XLNCDD(NCDD)
         ComboBox9.Text = XLNCDC(NCDC)
 
@@ -479,10 +479,10 @@ Partial Public Class FormMEMORIAL
         X77 = LineInput(2)
         X78 = LineInput(2)
 
-        TXT81.Text = X75
-        TXT82.Text = X76
-        TXT83.Text = X77
-        TXT84.Text = X78
+        TXT81.Text = Mid(X75, 4)
+        TXT82.Text = Mid(X76, 4)
+        TXT83.Text = Mid(X77, 4)
+        TXT84.Text = Mid(X78, 4)
 
         X79 = LineInput(2)
         X80 = LineInput(2)

@@ -188,12 +188,12 @@ Partial Public Class FormMEMORIAL
 
         ComboBox5.Text = X12
         ComboBox6.Text = X13
-        ' The numbers from records 61 to 63 are positions in the XLNCDA, XLNCDD and XLNCDC lists.
-        ' Each must be a whole number within its list's bounds.
+        ' The numbers from records 61 to 63 are the decimal places; XLNCDA starts at -1, so its
+        ' position is one more. Each must be within its list's bounds.
         NCDA = CInt(X61)
         NCDD = CInt(X62)
         NCDC = CInt(X63)
-        ComboBox11.Text = XLNCDA(NCDA)
+        ComboBox11.Text = XLNCDA(NCDA + 1)
         ComboBox8.Text = XLNCDD(NCDD)
         ComboBox9.Text = XLNCDC(NCDC)
         ' An empty record 14 falls back to "GERAL".

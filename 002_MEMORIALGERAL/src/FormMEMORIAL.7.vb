@@ -182,6 +182,8 @@ Partial Public Class FormMEMORIAL
             Next I
             SUB_PERIMETRO()
         End If
+        ' The .MEM goes first: for types 4 to 6 it computes the first vertex's values, stored next.
+        SUB_GRAVARDADOSX()
         K_MGEREG.SetValue("VSXDATA", XDATA, RegistryValueKind.String)
         K_MGEREG.SetValue("VSXAREAM2", XAREAM2, RegistryValueKind.String)
         K_MGEREG.SetValue("VSXAREAHA", XAREAHA, RegistryValueKind.String)
@@ -203,7 +205,6 @@ Partial Public Class FormMEMORIAL
         K_MGEREG.SetValue("VSX83", TXT83.Text, RegistryValueKind.String)
         K_MGEREG.SetValue("VSX84", TXT84.Text, RegistryValueKind.String)
         K_MGEREG.Close()
-        SUB_GRAVARDADOSX()
 
     End Sub
 
