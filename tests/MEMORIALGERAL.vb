@@ -223,6 +223,22 @@ Public Class MEMORIALGERALTests
         Assert.Equal({"0", "SAD-69", "51", "0"}, {CStr(Stored("VSXIDATUM")), Stored("VSXDATUM"), Stored("VSXMERIDIANO"), CStr(Stored("VSXNCDA"))})
     End Sub
 
+    <Fact>
+    Public Sub FAZMT_GivesTheGridAzimuthOfEachLegInEveryQuadrant()
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
+            k.SetValue("VSXNPT", 5, RegistryValueKind.DWord)
+            Dim xs = {500000, 500010, 500020, 500010, 500000}
+            Dim ys = {7400000, 7400010, 7400000, 7399990, 7400000}
+            For i As Integer = 0 To 4
+                k.SetValue("VSXCOORDX" & i, CStr(xs(i)))
+                k.SetValue("VSXCOORDY" & i, CStr(ys(i)))
+            Next
+        End Using
+        Dim form As FormMEMORIAL = Nothing
+        Dialog.Run(Command(), Sub(f) form = f)
+        Assert.Equal({"0°00'00,00""", "45°00'00,00""", "135°00'00,00""", "225°00'00,00""", "315°00'00,00"""}, Enumerable.Range(0, 5).Select(Function(i) form.FAZMT(i)))
+    End Sub
+
     Private Shared Sub HandOff(ByVal button As String)
         Dim run = Dialog.Run(Command(), Sub(f) CType(f.Controls.Find(button, True)(0), Button).PerformClick())
         Assert.True(run.ClosedItself)
