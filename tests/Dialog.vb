@@ -6,8 +6,9 @@ Imports System.Threading
 ''' <summary>
 ''' Runs a command on a UI thread, as the host does, and works its dialog: each step runs on a
 ''' tick of the thread's message loop once the dialog shows; a message box is read and answered,
-''' a file dialog is given the next name of Files (Nothing cancels it). After the last step the
-''' dialog is closed, if it has not closed itself.
+''' a file dialog is given the next name of Files (Nothing cancels it), a further window is
+''' noted and closed. A few ticks after the last step the dialog is closed, if it has not closed
+''' itself.
 ''' </summary>
 Public Class Dialog
 
@@ -22,6 +23,7 @@ Public Class Dialog
     Private ReadOnly steps As New Queue(Of Action(Of Form))
     Private failure As Exception
     Private busy, closing, answering As Boolean
+    Private idle As Integer
     Private ReadOnly answered As New HashSet(Of Form)
 
     ''' <summary>The working folder that the installer's stand-in is given.</summary>
@@ -63,7 +65,8 @@ Public Class Dialog
         Catch ex As Exception
             If failure Is Nothing Then failure = ex
         Finally
-            If Form IsNot Nothing Then Form.Dispose()
+            ' Windows the dialog still owns (a file dialog's) go on this thread, not at unload.
+            If Form IsNot Nothing Then Array.ForEach(Form.OwnedForms, Sub(owned) owned.Dispose())
             timer.Dispose()
             RemoveHandler Application.ThreadException, onError
         End Try
@@ -91,8 +94,15 @@ Public Class Dialog
                 Return
             End If
         Next
-        If busy Then Return
         If Form Is Nothing Then Form = open.FirstOrDefault(Function(f) f.GetType().Namespace <> "System.Windows.Forms")
+        Dim other As Form = open.FirstOrDefault(Function(f) f IsNot Form AndAlso f.GetType().Namespace <> "System.Windows.Forms")
+        If other IsNot Nothing Then
+            answered.Add(other)
+            Messages.Add("[form] " & other.GetType().Name)
+            other.BeginInvoke(New Action(AddressOf other.Close))
+            Return
+        End If
+        If busy Then Return
         If Form Is Nothing OrElse Form.IsDisposed OrElse Not Form.Visible Then Return
         busy = True
         Form.BeginInvoke(New Action(AddressOf NextStep))
@@ -103,6 +113,8 @@ Public Class Dialog
             If steps.Count > 0 Then
                 steps.Dequeue()(Form)
             ElseIf Not closing Then
+                idle += 1
+                If idle < 5 Then Return
                 closing = True
                 Form.Close()
             End If

@@ -66,4 +66,128 @@ Public Class MEMORIALINCRATests
         Assert.Contains("Vizinho 3", form.LBPONTOS.Items(3).ToString())
     End Sub
 
+    ''' <summary>The packed fields of a vertex as the registry holds them.</summary>
+    Private Shared Function Vertex(ByVal i As Integer) As String()
+        Return Stored("X20" & i).ToString().Split(";"c)
+    End Function
+
+    Private Shared Function Click(ByVal button As String) As Action(Of Form)
+        Return Sub(f) CType(f.Controls.Find(button, True)(0), Button).PerformClick()
+    End Function
+
+    <Fact>
+    Public Sub I1_ReadsTheOneValueAFieldLayout()
+        Store("X02", "Sitio Alegre", "X20", 2, "X210", "1", "X220", "ABCDM-001", "X250", "500000", "X260", "8200000", "X280", "Rio Azul", "X211", "2", "X221", "ABCDM-002", "X251", "500030", "X261", "8200040", "X341", "812.5")
+        Dim form As FormMEMORIAL = Nothing
+        Dialog.Run(Command(), Sub(f) form = f)
+        Assert.Equal("Sitio Alegre", form.TXTIMOVEL.Text)
+        Assert.Equal(2, form.LBPONTOS.Items.Count)
+        Assert.Contains("Rio Azul", form.LBPONTOS.Items(0).ToString())
+        Assert.Contains("36°52'12""", form.LBPONTOS.Items(1).ToString())
+        Assert.Contains("812,50", form.LBPONTOS.Items(1).ToString())
+    End Sub
+
+    <Fact>
+    Public Sub I1_ABrokenStateResetsTheKeyWithItsMessage_AndSairThenStoresOnlyTheCode()
+        Store("X02", "Perdido", "X00", "*", "X20", 1, "X200", "1;ABCDM-001;*")
+        Dim run = Dialog.Run(Command(), Click("CMDSAIR"))
+        Assert.Equal({"*** ERRO NA LEITURA/GRAVAÇÃO DE DADOS DO REGISTRO! *** CLIQUE EM SAIR E EXECUTE O MEMORIAL NOVAMENTE."}, run.Messages)
+        Assert.True(run.ClosedItself)
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
+            Assert.Equal({"VXTIPO"}, k.GetValueNames())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub I2_Code101ConvertsTheRtfToTextStores102AndCloses()
+        Dim rtf As String = Dialog.Folder & "memorial.rtf", txt As String = Dialog.Folder & "memorial.txt"
+        File.WriteAllText(rtf, "{\rtf1\ansi{\fonttbl\f0\fswiss Helvetica;}\f0\pard MEMORIAL DESCRITIVO\par Imovel: Fazenda {\b Boa} Vista\par}")
+        Store("VXTIPO", 101, "VXARQRTF", rtf, "VXARQTXT", txt)
+        Dim run = Dialog.Run(Command())
+        Assert.True(run.ClosedItself)
+        Assert.Equal(102, Stored("VXTIPO"))
+        Assert.Equal({"MEMORIAL DESCRITIVO", "Imovel: Fazenda Boa Vista"}, File.ReadAllText(txt).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
+
+    ''' <summary>A .MEM of the 00-* layout: one line a vertex, its fields tagged.</summary>
+    Private Shared Function IncraLayout() As String()
+        Dim lines As New List(Of String) From {"00-*", "01-9501234", "02-Fazenda Rio Verde", "03-Jose Lima", "04-Rio Verde", "05-GO", "06-Gleba 7", "07-555", "08-", "09-123.456.789-00", "10-", "11-51", "12-5000", "13-A2", "14-V", "15-S", "16-", "17-CNS1", "18-INC1", "19-2", "20-2"}
+        For i As Integer = 0 To 1
+            Dim fields As New List(Of String) From {"20" & i, "21-" & (i + 1), "22-ABCDV-00" & (i + 1), "23-" & (i * 50), "23A-", "23B-", "24-", "25-" & (500000 + i * 30), "26-" & (8200000 + i * 40), "27-", "28-Vizinho " & i}
+            fields.AddRange(Enumerable.Range(29, 22).Select(Function(n) n & "-" & If(n = 34, "790", "")))
+            fields.Add("*")
+            lines.Add(String.Join(";", fields))
+        Next
+        lines.AddRange({"51-", "52-", "53-", "54-", "55-", "56-SAD-69", "57-0", "58-", "59-", "60-", "61--1", "62-1", "63-2", "64-4", "65-1"})
+        lines.AddRange(Enumerable.Range(66, 25).Select(Function(n) n & "-" & If(n = 71, "Carlos", If(n = 84, "50.00", ""))))
+        Return lines.ToArray()
+    End Function
+
+    Private Shared Function Open(ByVal lines As String()) As FormMEMORIAL
+        Dim name As String = Dialog.Folder & "aberto.MEM"
+        File.WriteAllLines(name, lines)
+        Dim form As FormMEMORIAL = Nothing
+        Dim run As New Dialog
+        run.Files.Enqueue(name)
+        run.Start(Command(), Click("CMDABRIRDADOS"), Sub(f) form = f)
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub I3_AbrirReadsThe00StarLayout()
+        Dim form As FormMEMORIAL = Open(IncraLayout())
+        Assert.Equal({"9501234", "Fazenda Rio Verde", "Gleba 7", "123.456.789-00", "CNS1", "INC1", "Carlos"}, {form.TXTCODIGO.Text, form.TXTIMOVEL.Text, form.TXTCOMARCA.Text, form.TXTCPFCNPJ.Text, form.TXTCNS.Text, form.TXTCINCRA.Text, form.TXTRESPONSAVEL.Text})
+        Assert.Equal({"51", "5000", "A2", "V", "S", "SAD-69"}, {form.ComboBox4.Text, form.ComboBox5.Text, form.ComboBox6.Text, form.ComboBox1.Text, form.ComboBox3.Text, form.ComboBox7.Text})
+        Assert.Equal({"-1", "1", "2", "4", "1"}, {form.ComboBox11.Text, form.ComboBox12.Text, form.ComboBox13.Text, form.ComboBox14.Text, form.ComboBox15.Text})
+        Assert.Equal(2, Dialog.PrivateField(form, "XSGL"))
+        Assert.Equal(2, form.LBPONTOS.Items.Count)
+        Assert.Contains("Vizinho 1", form.LBPONTOS.Items(1).ToString())
+        Assert.Contains("790,0", form.LBPONTOS.Items(1).ToString())
+    End Sub
+
+    <Fact>
+    Public Sub I3_AbrirReadsThe00StarStarLayoutOfMemorialGeral()
+        Dim lines As New List(Of String) From {"00**G", "01-", "02-Sitio Novo", "03-Maria", "04-Campinas", "05-SP", "06-", "07-", "08-", "09-", "10-", "11-45", "12-1000", "13-A3", "14-", "15-", "16-", "17-", "18-", "19-", "20-2"}
+        For i As Integer = 0 To 1
+            lines.AddRange({"21-" & (i + 1), "22-V-" & (i + 1), "23-" & "250.5".PadRight(17) & "3".PadRight(20) & "7", "24-", "25-" & (300000 + i * 100), "26-7000000", "27-", "28-Rio Claro " & i})
+            lines.AddRange(Enumerable.Range(29, 22).Select(Function(n) n & "-"))
+        Next
+        lines.AddRange({"51-", "52-", "53-", "54-", "55-", "56-WGS-84", "57-2", "58-", "59-", "60-", "61-2", "62-1", "63-2", "64-", "65-"})
+        lines.AddRange(Enumerable.Range(66, 25).Select(Function(n) n & "-"))
+        Dim form As FormMEMORIAL = Open(lines.ToArray())
+        Assert.Equal({"Sitio Novo", "Maria", "45", "WGS-84", "2", "1", "2", "3", "3"}, {form.TXTIMOVEL.Text, form.TXTPROPRIETARIO.Text, form.ComboBox4.Text, form.ComboBox7.Text, form.ComboBox11.Text, form.ComboBox12.Text, form.ComboBox13.Text, form.ComboBox14.Text, form.ComboBox15.Text})
+        Assert.Equal(2, form.LBPONTOS.Items.Count)
+        Assert.Contains("Rio Claro 1", form.LBPONTOS.Items(1).ToString())
+        Assert.Equal({"250.5", "3", "7"}, {Trim(Dialog.PrivateField(form, "XDISTANCIA")(1)), Trim(Dialog.PrivateField(form, "XRAIO")(1)), Dialog.PrivateField(form, "XCOMP")(1)})
+    End Sub
+
+    <Fact>
+    Public Sub I3_AbrirReadsThe01Layout()
+        Dim form As FormMEMORIAL = Open({"01-", "02-Chacara Velha", "03-Pedro", "04-Jatai", "05-GO", "06-Gleba 2", "07-77", "11-57", "12-10000", "13-A4H", "19-1", "20-1", "21-1", "22-ABCDM-001", "23-12.5", "24-", "25-500000", "26-8200000", "27-", "28-Vizinho", "29-", "30-", "31-", "41-01/02/2003", "42-100", "43-0.01", "44-12.5", "51-", "52-", "53-", "54-", "55-", "56-", "57-1", "58-", "59-", "60-3", "61-4 1", "71-Rita"})
+        Assert.Equal({"Chacara Velha", "Gleba 2", "57", "10000", "A4H", "Córrego Alegre", "Rita"}, {form.TXTIMOVEL.Text, form.TXTCOMARCA.Text, form.ComboBox4.Text, form.ComboBox5.Text, form.ComboBox6.Text, form.ComboBox7.Text, form.TXTRESPONSAVEL.Text})
+        Assert.Equal({"1", "3", "4"}, {form.ComboBox11.Text, form.ComboBox12.Text, form.ComboBox13.Text})
+        Assert.Single(form.LBPONTOS.Items)
+        Assert.Contains("Vizinho", form.LBPONTOS.Items(0).ToString())
+    End Sub
+
+    <Fact>
+    Public Sub I4_SalvarWritesThe00StarLayoutAndOpeningItGivesTheSameData()
+        Dim first As String = Dialog.Folder & "um.MEM", second As String = Dialog.Folder & "dois.MEM"
+        File.WriteAllLines(second, IncraLayout())
+        Dim run As New Dialog
+        run.Files.Enqueue(second)
+        run.Files.Enqueue(first)
+        run.Start(Command(), Click("CMDABRIRDADOS"), Click("CMDSALVARDADOS"))
+        Assert.Equal({"[file] " & second, "[file] " & first, first & " GRAVADADOS COM SUCESSO!"}, run.Messages)
+        Dim saved = File.ReadAllLines(first)
+        Assert.Equal(IncraLayout().Take(20), saved.Take(20))
+        Dialog.Install()
+        File.WriteAllLines(first, saved)
+        run = New Dialog
+        run.Files.Enqueue(first)
+        run.Files.Enqueue(second)
+        run.Start(Command(), Click("CMDABRIRDADOS"), Click("CMDSALVARDADOS"))
+        Assert.Equal(saved, File.ReadAllLines(second))
+    End Sub
+
 End Class

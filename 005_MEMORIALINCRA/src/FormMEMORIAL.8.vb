@@ -190,7 +190,7 @@ Partial Public Class FormMEMORIAL
         ComboBox7.Text = XLDATUM(IDATUM)
         XDATUM = XLDATUM(IDATUM)
 
-        ComboBox11.Text = XLNCDA(NCDA)
+        ComboBox11.Text = XLNCDA(NCDA + 1)
         ComboBox12.Text = XLNCDD(NCDD)
         ComboBox13.Text = XLNCDC(NCDC)
         ComboBox14.Text = XLNCDG(NCDG)
