@@ -81,7 +81,7 @@ Public Class Dialog
             answered.Add(box)
             Messages.Add(PrivateField(box, "msgbox_text"))
             Dim buttons As Button() = PrivateField(box, "buttons")
-            Dim chosen As Button = buttons.FirstOrDefault(Function(b) b IsNot Nothing AndAlso b.DialogResult = Answer)
+            Dim chosen As Button = buttons.FirstOrDefault(Function(b) b IsNot Nothing AndAlso b.Text.Replace("&", "") = Answer.ToString())
             If chosen Is Nothing Then chosen = buttons.First(Function(b) b IsNot Nothing)
             box.BeginInvoke(New Action(AddressOf chosen.PerformClick))
             Return

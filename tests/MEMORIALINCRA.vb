@@ -28,13 +28,13 @@ Public Class MEMORIALINCRATests
     End Sub
 
     ''' <summary>
-    ''' A square of 100 m sides, closed on its first point, in the packed layout (X00 "*"): one
+    ''' A square of 100 m sides, listed clockwise and closed on its first point, in the packed layout (X00 "*"): one
     ''' value a vertex, its 32 fields split by ";".
     ''' </summary>
     Private Shared Sub StoreSquare(Optional ByVal east As Integer = 500000)
         Store("X00", "*", "X02", "Fazenda Santa Rita", "X03", "Ana Souza", "X04", "Goiania", "X05", "GO", "X06", "Gleba 1", "X07", "1234", "X11", "51")
-        Dim xs = {east, east + 100, east + 100, east, east}
-        Dim ys = {8200000, 8200000, 8200100, 8200100, 8200000}
+        Dim xs = {east, east, east + 100, east + 100, east}
+        Dim ys = {8200000, 8200100, 8200100, 8200000, 8200000}
         Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
             k.SetValue("X20", 5, RegistryValueKind.DWord)
             For i As Integer = 0 To 4
@@ -188,6 +188,140 @@ Public Class MEMORIALINCRATests
         run.Files.Enqueue(second)
         run.Start(Command(), Click("CMDABRIRDADOS"), Click("CMDSALVARDADOS"))
         Assert.Equal(saved, File.ReadAllLines(second))
+    End Sub
+
+    <Fact>
+    Public Sub I5_EditingPointsAndSettingsGoesBackIntoTheRows()
+        StoreSquare()
+        Dim form As FormMEMORIAL = Nothing
+        Dialog.Run(Command(), Sub(f)
+                                  form = f
+                                  form.LBPONTOS.SelectedIndex = 0
+                              End Sub,
+                   Sub(f)
+                       Assert.Equal({"ABCDM-001", "Vizinho 0", "800"}, {form.TXTPONTO.Text, form.TXTCONFRONTANTE.Text, form.TXTCOORDZ.Text})
+                       form.TXTCONFRONTANTE.Text = "Estrada Municipal"
+                       form.TXTCOORDZ.Text = "801.25"
+                       form.ComboBox1.SelectedIndex = 2
+                       form.LBPONTOS.SelectedIndex = 2
+                   End Sub,
+                   Sub(f)
+                       form.ComboBox1.SelectedIndex = 3
+                       form.ComboBox11.Text = "1"
+                       form.ComboBox13.Text = "1"
+                       form.ComboBox7.Text = "SAD-69"
+                       CType(form.Controls.Find("RB2", True)(0), RadioButton).Checked = True
+                       form.CMDSAIR.PerformClick()
+                   End Sub)
+        Assert.Equal({"ABCDV-001", "Estrada Municipal", "801.25"}, Vertex(0).Where(Function(v, i) i = 1 Or i = 9 Or i = 15))
+        Assert.Equal({"ABCDV-001", "ABCDO-003"}, {Vertex(4)(1), Vertex(2)(1)})
+        Assert.Contains("0°00'00,0""", form.LBPONTOS.Items(0).ToString())
+        Assert.Contains("500100,0", form.LBPONTOS.Items(2).ToString().Replace(".", ""))
+        Assert.Equal({1, 0, 2, 1}, {Stored("X61"), Stored("X57"), Stored("X19"), Stored("X63")})
+    End Sub
+
+    <Fact>
+    Public Sub I6_ButtonsThatHandOffAtOnceStoreTheirCodeAndTheDataAndClose()
+        StoreSquare()
+        For Each pair In {("CMDNOVOSDADOS", 2), ("CMDSELECIONARPOLILINHA", 20), ("CMDIMPORTARPONTOS", 21), ("CMDEXPORTAXLS", 31), ("CMDCONFRONTANTES", 33), ("CMDVIDEOAULA", 14)}
+            Dim run = Dialog.Run(Command(), Sub(f) CType(f, FormMEMORIAL).TXTCNS.Text = pair.Item1, Click(pair.Item1))
+            Assert.True(run.ClosedItself)
+            Assert.Equal({pair.Item2, pair.Item1}, {Stored("VXTIPO"), Stored("X17")})
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub I7_AnEmptyRequiredFieldStopsWithItsMessage()
+        StoreSquare()
+        Dim fields = {"TXTIMOVEL", "TXTPROPRIETARIO", "TXTMUNICIPIO", "TXTESTADO", "TXTCOMARCA", "TXTMATRICULA", "ComboBox4", "ComboBox3", "ComboBox5", "ComboBox6", "ComboBox7"}
+        Dim run = Dialog.Run(Command(), Sub(f)
+                                            For Each name In fields
+                                                Dim field As Control = f.Controls.Find(name, True)(0)
+                                                Dim kept As String = field.Text
+                                                field.Text = ""
+                                                For Each button In {"CMDQUADROANALITICO", "CMDGERARMEMORIALDOCLSP", "CMDGERARMEMORIALRTFLSP", "CMDINSERIRFORMATO", "CMDPLANILHAODS", "CMDPLANILHAXLS", "CMDIAG"}
+                                                    Click(button)(f)
+                                                Next
+                                                field.Text = kept
+                                            Next
+                                        End Sub)
+        Assert.False(run.ClosedItself)
+        Dim told = {"Imovel", "Proprietario", "Municipio", "Estado", "Gleba", "Matricula", "um MERIDIANO", "um HEMISFERIO", "uma ESCALA", "um FORMATO", "um DATUM"}
+        Dim expected As New List(Of String)
+        For Each word In told
+            Dim message = If(word.Contains(" "), "*** Selecione " & word & ". ***", If(word = "Gleba" Or word = "Matricula", "*** Informe a " & word & ". ***", "*** Informe o " & word & ". ***"))
+            expected.AddRange(Enumerable.Repeat(message, 6))
+            expected.Add("Estas altitudes são apenas para estudo!" & vbNewLine & "Importa altitudes do Google Earth?")
+            expected.Add(message)
+        Next
+        Assert.Equal(expected, run.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub I7_ButtonsThatCheckFirstStoreTheirCodeAndClose_AltitudesAfterYes()
+        StoreSquare()
+        For Each pair In {("CMDGERARMEMORIALDOCLSP", 5), ("CMDGERARMEMORIALRTFLSP", 55), ("CMDINSERIRFORMATO", 6), ("CMDPLANILHAODS", 91), ("CMDPLANILHAXLS", 92), ("CMDIAG", 7)}
+            Dim run = Dialog.Run(Command(), Click(pair.Item1))
+            Assert.True(run.ClosedItself)
+            Assert.Equal(pair.Item2, Stored("VXTIPO"))
+        Next
+        Dim refused As New Dialog With {.Answer = DialogResult.No}
+        refused.Start(Command(), Click("CMDIAG"))
+        Assert.False(refused.ClosedItself)
+        Assert.Equal(7, Stored("VXTIPO"))
+    End Sub
+
+    <Fact>
+    Public Sub I7_QuadroAnaliticoComputesTheGeodeticAndLocalValues()
+        StoreSquare()
+        Dim run = Dialog.Run(Command(), Click("CMDQUADROANALITICO"))
+        Assert.True(run.ClosedItself)
+        Assert.Equal(4, Stored("VXTIPO"))
+        Dim first = Vertex(0)
+        Assert.Equal({"0.99960000", "16°16'51,000"" S", "51°0'00,000"" W"}, first.Skip(10).Take(3))
+        Assert.Equal({"ABCDM-001", "51°0'00,000"" W", "16°16'51,000"" S", "0.99960000", "+0°0'00.000"" "}, {Stored("X51"), Stored("X52"), Stored("X53"), Stored("X54"), Stored("X55")})
+        Assert.InRange(CDbl(Stored("X85")), 10010.4, 10010.7)
+        Assert.InRange(CDbl(Stored("X87")), 400.19, 400.23)
+        Assert.Equal("400", Stored("X84"))
+    End Sub
+
+    <Fact>
+    Public Sub I7_AwayFromTheMeridianTheScaleFactorAndConvergenceGrow()
+        StoreSquare(600000)
+        Dialog.Run(Command(), Sub(f) CType(f.Controls.Find("RB2", True)(0), RadioButton).Checked = True, Click("CMDPLANILHAXLS"))
+        Dim first = Vertex(0)
+        Assert.InRange(CDbl(first(10)), 0.99972, 0.999726)
+        Assert.Equal({"16°16'43,5", "50°3'50,6"}, {Left(first(11), 10), Left(first(12), 9)})
+        Assert.Equal("-0°15'44.", Left(Stored("X55"), 9))
+        Assert.InRange(CDbl(Stored("X85")), 10007.8, 10008.2)
+        Assert.InRange(CDbl(Stored("X87")), 400.15, 400.17)
+    End Sub
+
+    <Fact>
+    Public Sub I8_BancoDeDadosTellsItsStateThenOpensFORMBD()
+        Dim run = Dialog.Run(Command(), Click("CMDBD"))
+        Assert.Equal({"*** MODULO EM DESENVOLVIMENTO. NÃO DISPONIVEL PARA USO! ***", "[form] FORMBD"}, run.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub I9_SairSavesTheWholeStateAndCloses()
+        StoreSquare()
+        Dim run = Dialog.Run(Command(), Sub(f) CType(f, FormMEMORIAL).TXTMUNICIPIO.Text = "Anapolis", Click("CMDSAIR"))
+        Assert.True(run.ClosedItself)
+        Assert.Equal({"Anapolis", "0", "*", "5"}, {Stored("X04"), CStr(Stored("VXTIPO")), Stored("X00"), CStr(Stored("X20"))})
+        Assert.Equal("Vizinho 3", Vertex(3)(9))
+    End Sub
+
+    <Fact>
+    Public Sub Salvar_AfterAComputingCodeWritesEachVertexGeodeticValues()
+        StoreSquare()
+        Store("VXTIPO", 4)
+        Dim name As String = Dialog.Folder & "quadro.MEM"
+        Dim run As New Dialog
+        run.Files.Enqueue(name)
+        run.Start(Command(), Click("CMDSALVARDADOS"))
+        Dim fields = File.ReadAllLines(name)(21).Split(";"c)
+        Assert.Equal({"29-0.99960000", "30-16°16'51,000"" S", "31-51°0'00,000"" W"}, fields.Skip(11).Take(3))
     End Sub
 
 End Class

@@ -217,7 +217,7 @@ Partial Public Class FormMEMORIAL
     Private Sub CMDBD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMDBD.Click
 
         'BANCO DE DADOS   -- EM EXPERIMENTAÇÃO NAO DISPONIVEL PQ IRIA COMPLICAR DEMAIS SOFTWARE JA ABRANGENTE
-        MsgBox("*** MODULO EM DESNVOLVIMENTO. NÃO DISPONIVEL PARA USO! ***")
+        MsgBox("*** MODULO EM DESENVOLVIMENTO. NÃO DISPONIVEL PARA USO! ***")
         Dim D As New FORMBD
         D.ShowDialog()
         Exit Sub

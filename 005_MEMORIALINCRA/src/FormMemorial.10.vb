@@ -27,6 +27,7 @@ Partial Public Class FormMEMORIAL
         Dim G As Integer, M As Integer, S As Double
         Dim VLA1 As String, VLO1 As String
 
+        PI = 3.14159265358979
 
         X = Val(Me.VUTMX)
         ' Rounds to NCDC decimals before the conversion. Val reads only a period as the decimal
