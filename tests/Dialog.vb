@@ -48,7 +48,7 @@ Public Class Dialog
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
         If Not thread.Join(120000) Then Throw New TimeoutException("the dialog did not close: " & String.Join(" | ", Messages))
-        If failure IsNot Nothing Then Throw New Exception("in the dialog: " & failure.ToString(), failure)
+        If failure IsNot Nothing Then Throw New Exception("in the dialog, after " & String.Join(" | ", Messages) & ": " & failure.ToString(), failure)
         Return Me
     End Function
 

@@ -180,8 +180,8 @@ Partial Public Class FormSHPEXP
             .ShapeFields(3).Value = Now
             '
             ' Lê os dados do arquivo de texto ..
-            Bestellung = LineInput(3)
             Do While Not EOF(3)
+                Bestellung = LineInput(3)
                 '
                 ' Separação de Campos (ID_PONTO, X, Y).
                 XID = Mid(Bestellung, 1, 10)
@@ -190,7 +190,6 @@ Partial Public Class FormSHPEXP
                 '
                 ' Adiciona um vertice (X,Y).
                 Vertice = .Vertices.AddVertice(X, Y)
-                Bestellung = LineInput(3)
             Loop
             '
             ' Neste ponto ainda não há dados gravados no Arquivo. este comando grava os dados no disco.
@@ -270,7 +269,9 @@ Partial Public Class FormSHPEXP
         XLF = N * VE11 * (1 + (N2 / 3)) + 500000
         XLC = VN10 * N * (1 + N2) + (0.9996 * C2 * (LATY - XCC * J + XCLAMDA * XV - XM * XI))
 
-        NORTE = XLC
+        ' The hemisphere is fixed at "S" (CBOX2), so the northing carries the 10,000,000 m false
+        ' northing of the southern UTM zones.
+        NORTE = XLC + 10000000
         ESTE = XLF
         ZONA = ZONE
 
