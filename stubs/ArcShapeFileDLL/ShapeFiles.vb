@@ -142,15 +142,9 @@ Public Class ShapeField
 End Class
 
 Public Class ShapeFields
-    Inherits List(Of ShapeField)
+    Inherits OneBased(Of ShapeField)
 
     Friend Defined As Integer
-
-    Default Public Shadows ReadOnly Property Item(ByVal index As Integer) As ShapeField
-        Get
-            Return MyBase.Item(index - 1)
-        End Get
-    End Property
 
     Public Function CreateField(ByVal name As String, ByVal type As ShapeFiles.eFieldType, Optional ByVal size As Integer = 0, Optional ByVal decimals As Integer = 0) As ShapeField
         Dim field As New ShapeField With {.FieldName = name, .FieldType = type, .Size = size, .Decimals = decimals}
@@ -165,13 +159,7 @@ Public Class Part
 End Class
 
 Public Class Parts
-    Inherits List(Of Part)
-
-    Default Public Shadows ReadOnly Property Item(ByVal index As Integer) As Part
-        Get
-            Return MyBase.Item(index - 1)
-        End Get
-    End Property
+    Inherits OneBased(Of Part)
 End Class
 
 Public Class Vertice
@@ -182,17 +170,22 @@ Public Class Vertice
 End Class
 
 Public Class Vertices
-    Inherits List(Of Vertice)
-
-    Default Public Shadows ReadOnly Property Item(ByVal index As Integer) As Vertice
-        Get
-            Return MyBase.Item(index - 1)
-        End Get
-    End Property
+    Inherits OneBased(Of Vertice)
 
     Public Function AddVertice(ByVal x As Double, ByVal y As Double) As Vertice
         Dim point As New Vertice With {.X_Cord = x, .Y_Cord = y, .PartNo = 1}
         Add(point)
         Return point
     End Function
+End Class
+
+''' <summary>A list whose items are numbered from 1.</summary>
+Public Class OneBased(Of T)
+    Inherits List(Of T)
+
+    Default Public Shadows ReadOnly Property Item(ByVal index As Integer) As T
+        Get
+            Return MyBase.Item(index - 1)
+        End Get
+    End Property
 End Class

@@ -2,7 +2,6 @@
 ' as NETLOAD does, calls Initialize on their IExtensionApplication classes, then reads command
 ' names at its Command: prompt and runs the method whose CommandMethod carries that name, until
 ' the end of input.
-Imports System.Collections.Generic
 Imports System.Reflection
 Imports Autodesk.AutoCAD.Runtime
 
