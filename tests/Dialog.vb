@@ -36,6 +36,13 @@ Public Class Dialog
         INSTALADOR.INSTALADOR.Main({Folder})
     End Sub
 
+    ''' <summary>A value of a registry key under HKEY_CURRENT_USER, as the program stored it.</summary>
+    Public Shared Function Stored(ByVal key As String, ByVal name As String) As Object
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(key)
+            Return k.GetValue(name)
+        End Using
+    End Function
+
     Public Shared Function Run(ByVal command As Action, ByVal ParamArray steps As Action(Of Form)()) As Dialog
         Return New Dialog().Start(command, steps)
     End Function

@@ -14,9 +14,7 @@ Public Class MEMORIALGERALTests
     End Function
 
     Private Shared Function Stored(ByVal name As String) As Object
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
-            Return k.GetValue(name)
-        End Using
+        Return Dialog.Stored(Key, name)
     End Function
 
     ''' <summary>A square of 100 m sides on the central meridian 45 (E 500000), closed on its first point.</summary>

@@ -14,9 +14,7 @@ Public Class MEMORIALINCRATests
     End Function
 
     Private Shared Function Stored(ByVal name As String) As Object
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
-            Return k.GetValue(name)
-        End Using
+        Return Dialog.Stored(Key, name)
     End Function
 
     Private Shared Sub Store(ByVal ParamArray pairs As Object())

@@ -17,9 +17,7 @@ Public Class SHPIMPTests
     End Function
 
     Private Shared Function Stored(ByVal name As String) As Object
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
-            Return k.GetValue(name)
-        End Using
+        Return Dialog.Stored(Key, name)
     End Function
 
     <Fact>
