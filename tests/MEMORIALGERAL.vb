@@ -270,6 +270,10 @@ Public Class MEMORIALGERALTests
         Dim lines = File.ReadAllLines(Dialog.Folder & "MEMORIAL0.MEM")
         Assert.Equal({"29-0.99960000", "31-45°0'00.000"" W"}, {lines(21 + 3 * 30 + 8), lines(21 + 3 * 30 + 10)})
         Assert.Equal(Stored("VSXCONVER"), Mid(lines(21 + 150 + 4), 4))
+        StoreSquare()
+        HandOff("CMDQUADROANALITICO")
+        Assert.Equal("-00°00'00.00", Left(Stored("VSXCONVER"), 12))
+        Assert.Equal(Stored("VSXCONVER"), Mid(File.ReadAllLines(Dialog.Folder & "MEMORIAL0.MEM")(21 + 150 + 4), 4))
     End Sub
 
     <Fact>

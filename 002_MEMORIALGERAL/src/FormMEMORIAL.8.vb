@@ -180,7 +180,7 @@ Partial Public Class FormMEMORIAL
 
         ' For -45.3015: LONGS = -45 and LONGM = -30.15. Int gives -31, so LONGR = -0.5 and the
         ' seconds term is -15/3600, giving -45.504167, which is 45°30'15" W.
-        If LONG1 < 0 Then LONGS = (1 + Int(LONG1)) Else LONGS = Int(LONG1)
+        If LONG1 < 0 Then LONGS = Fix(LONG1) Else LONGS = Int(LONG1)
         LONGM = (LONG1 - LONGS) * 100
         If Int(LONGM) < 0 Then
             LONGR = Int(LONGM + 1) / 60
@@ -195,7 +195,7 @@ Partial Public Class FormMEMORIAL
         COEFE = 0.01922607421875 * EE8 + 0.0528717041015625 * EE10
         COEFF = 0.00487518310546875 * EE10
 
-        If LC < 0 Then LATS = (1 + Int(LC)) Else LATS = Int(LC)
+        If LC < 0 Then LATS = Fix(LC) Else LATS = Int(LC)
         LATM = (LC - LATS) * 100
         If Int(LATM) < 0 Then
             LATR = Int(LATM + 1) / 60
@@ -206,7 +206,7 @@ Partial Public Class FormMEMORIAL
         End If
 
         ' Repeats the longitude unpacking, so LONGDEC2 always equals LONGDEC.
-        If LONG1 < 0 Then LONGS2 = (1 + Int(LONG1)) Else LONGS2 = Int(LONG1)
+        If LONG1 < 0 Then LONGS2 = Fix(LONG1) Else LONGS2 = Int(LONG1)
         LONGM2 = (LONG1 - LONGS2) * 100
         If Int(LONGM2) < 0 Then
             LONGR2 = Int(LONGM2 + 1) / 60
@@ -230,7 +230,7 @@ Partial Public Class FormMEMORIAL
         ARCENT = EF ^ 2
 
         ' Repeats the latitude unpacking, so LATDEC2 always equals LATDEC.
-        If LC < 0 Then LATS2 = (1 + Int(LC)) Else LATS2 = Int(LC)
+        If LC < 0 Then LATS2 = Fix(LC) Else LATS2 = Int(LC)
         LATM2 = (LC - LATS2) * 100
         If Int(LATM2) < 0 Then
             LATR2 = Int(LATM2 + 1) / 60
@@ -299,9 +299,10 @@ Partial Public Class FormMEMORIAL
         CONVDMS = -(CONVMINI / 100 + CONVGR + CONVSEGD)
         VCONV = CONVDMS
 
-        VCM = Format(VCONV, "#00.000000")
-        ' The slices assume a sign, two degree digits and one separator. "-00.304500" yields "-00"
-        ' and "30", with seconds rebuilt from CONVSEGD: -00°30'45.00" plus a trailing space.
+        VCM = Format(VCONV, "#00.000000;-#00.000000;-00.000000")
+        ' The slices assume a sign (zero takes one from the format's third section), two degree
+        ' digits and one separator. "-00.304500" yields "-00" and "30", with seconds rebuilt from
+        ' CONVSEGD: -00°30'45.00" plus a trailing space.
         VCM = Mid(VCM, 1, 3) & "°" & Mid(VCM, 5, 2) & "'" & Format(CONVSEGD * 10000, "00.00") & """ "
 
     End Sub
