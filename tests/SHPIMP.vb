@@ -31,14 +31,17 @@ Public Class SHPIMPTests
 
     <Fact>
     Public Sub S2_ImportWritesTheListingAndTheUtmPointsOfZone23()
-        Dim shape As String = Dialog.Folder & "lote.shp"
+        Dim shape As String = Dialog.Folder & "LOTE.SHP"
         Dim ring = New Coordinate() {New Coordinate(-45, -23.5), New Coordinate(-45, -23), New Coordinate(-44, -23), New Coordinate(-44, -23.5), New Coordinate(-45, -23.5)}
         Dim lote As New Feature(New Polygon(New LinearRing(ring)), New AttributesTable From {{"NOME", "Lote 7"}, {"AREA", 12.5}})
-        Shapefile.WriteAllFeatures({lote}, shape)
+        Shapefile.WriteAllFeatures({lote}, Dialog.Folder & "LOTE.shp")
+        For Each extension In {"shp", "shx", "dbf"}
+            File.Move(Dialog.Folder & "LOTE." & extension, Dialog.Folder & "LOTE." & extension.ToUpperInvariant())
+        Next
         Dim run As New Dialog
         run.Files.Enqueue(shape)
         run.Start(Program(), Sub(f) CType(f, FormSHPEXP).CMDIMP.PerformClick())
-        Dim listing As String = Dialog.Folder & "lote.TXT", points As String = Dialog.Folder & "lote.PTS"
+        Dim listing As String = Dialog.Folder & "LOTE.TXT", points As String = Dialog.Folder & "LOTE.PTS"
         Assert.Equal({"[file] " & shape, "5", listing & vbNewLine & "ABERTO COM => 1 REGISTROS"}, run.Messages)
         Assert.True(run.ClosedItself)
         Assert.Equal({"1", shape, points}, {CStr(Stored("ITIPO")), Stored("ARQSHP"), Stored("ARQPTS")})
@@ -68,7 +71,8 @@ Public Class SHPIMPTests
         Dim shape As String = Dialog.Folder & "saida.SHP"
         run = Dialog.Run(Program())
         Assert.Equal({shape & vbNewLine & " CRIADO COM SUCESSO!"}, run.Messages)
-        Dim written = Shapefile.ReadAllFeatures(shape).Single()
+        Dim written = Shapefile.ReadAllFeatures(File.OpenRead(shape), File.OpenRead(Dialog.Folder & "saida.DBF")).Single()
+        Assert.True(File.Exists(Dialog.Folder & "saida.SHX"))
         Assert.Equal({500000.0, 7400000.0, 500100.5, 7400000.0, 500100.5, 7400200.25}, written.Geometry.Coordinates.SelectMany(Function(c) {c.X, c.Y}))
         Assert.Equal({"Texto½", 1.23, Today}, {written.Attributes("TextField"), written.Attributes("NumField"), CDate(written.Attributes("DateField")).Date})
     End Sub

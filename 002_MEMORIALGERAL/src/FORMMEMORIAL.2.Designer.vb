@@ -627,7 +627,7 @@ Partial Class FormMEMORIAL
         Me.Label21.Location = New System.Drawing.Point(6, 166)
         Me.Label21.Name = "Label21"
         Me.Label21.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Label21.Size = New System.Drawing.Size(55, 12)
+        Me.Label21.Size = New System.Drawing.Size(55, 16)
         Me.Label21.TabIndex = 42
         Me.Label21.Text = "NCD Azm"
         '
@@ -789,7 +789,7 @@ Partial Class FormMEMORIAL
         Me.Label6.Location = New System.Drawing.Point(68, 166)
         Me.Label6.Name = "Label6"
         Me.Label6.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Label6.Size = New System.Drawing.Size(55, 12)
+        Me.Label6.Size = New System.Drawing.Size(55, 16)
         Me.Label6.TabIndex = 9
         Me.Label6.Text = "NCD Dist"
         '
@@ -801,7 +801,7 @@ Partial Class FormMEMORIAL
         Me.Label25.Location = New System.Drawing.Point(129, 166)
         Me.Label25.Name = "Label25"
         Me.Label25.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Label25.Size = New System.Drawing.Size(65, 12)
+        Me.Label25.Size = New System.Drawing.Size(65, 16)
         Me.Label25.TabIndex = 10
         Me.Label25.Text = "NCD Coords"
         '
@@ -837,7 +837,7 @@ Partial Class FormMEMORIAL
         Me.Label10.Location = New System.Drawing.Point(3, 118)
         Me.Label10.Name = "Label10"
         Me.Label10.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Label10.Size = New System.Drawing.Size(72, 11)
+        Me.Label10.Size = New System.Drawing.Size(72, 16)
         Me.Label10.TabIndex = 1
         Me.Label10.Text = "Escala=> 1:"
         '
@@ -849,7 +849,7 @@ Partial Class FormMEMORIAL
         Me.Label11.Location = New System.Drawing.Point(118, 118)
         Me.Label11.Name = "Label11"
         Me.Label11.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Label11.Size = New System.Drawing.Size(60, 11)
+        Me.Label11.Size = New System.Drawing.Size(60, 16)
         Me.Label11.TabIndex = 2
         Me.Label11.Text = "Formato"
         '

@@ -853,14 +853,14 @@ Partial Class FormMEMORIAL
         '
         Me.CMDCONFRONTANTES.Location = New System.Drawing.Point(544, 4)
         Me.CMDCONFRONTANTES.Name = "CMDCONFRONTANTES"
-        Me.CMDCONFRONTANTES.Size = New System.Drawing.Size(104, 44)
+        Me.CMDCONFRONTANTES.Size = New System.Drawing.Size(116, 44)
         Me.CMDCONFRONTANTES.TabIndex = 5
         Me.CMDCONFRONTANTES.Text = "CONFRONTANTES"
         Me.CMDCONFRONTANTES.UseVisualStyleBackColor = True
         '
         'CMDEXPORTAXLS
         '
-        Me.CMDEXPORTAXLS.Location = New System.Drawing.Point(652, 4)
+        Me.CMDEXPORTAXLS.Location = New System.Drawing.Point(664, 4)
         Me.CMDEXPORTAXLS.Name = "CMDEXPORTAXLS"
         Me.CMDEXPORTAXLS.Size = New System.Drawing.Size(104, 44)
         Me.CMDEXPORTAXLS.TabIndex = 6
@@ -869,7 +869,7 @@ Partial Class FormMEMORIAL
         '
         'CMDBD
         '
-        Me.CMDBD.Location = New System.Drawing.Point(760, 4)
+        Me.CMDBD.Location = New System.Drawing.Point(772, 4)
         Me.CMDBD.Name = "CMDBD"
         Me.CMDBD.Size = New System.Drawing.Size(104, 44)
         Me.CMDBD.TabIndex = 7
@@ -878,7 +878,7 @@ Partial Class FormMEMORIAL
         '
         'CMDVIDEOAULA
         '
-        Me.CMDVIDEOAULA.Location = New System.Drawing.Point(868, 4)
+        Me.CMDVIDEOAULA.Location = New System.Drawing.Point(880, 4)
         Me.CMDVIDEOAULA.Name = "CMDVIDEOAULA"
         Me.CMDVIDEOAULA.Size = New System.Drawing.Size(104, 44)
         Me.CMDVIDEOAULA.TabIndex = 8

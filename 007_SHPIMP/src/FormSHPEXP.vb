@@ -71,7 +71,7 @@ Partial Public Class FormSHPEXP
         OpenFileDialog1.Title = "Selecione Arquivo de SHAPE.."
         OpenFileDialog1.FileName = LLIN
         OpenFileDialog1.DefaultExt = "SHP"
-        OpenFileDialog1.Filter = "Arquivo de SHAPE (*.SHP) |*.SHP"
+        OpenFileDialog1.Filter = "Arquivo de SHAPE (*.SHP) |*.SHP;*.shp"
         OpenFileDialog1.ShowDialog()
         LLIN = OpenFileDialog1.FileName
         K_IESREG.SetValue("ARQSHP", LLIN, RegistryValueKind.String)

@@ -46,7 +46,12 @@ Public Class ShapeFiles
     Public Sub OpenShape(ByVal fileName As String)
         path = fileName
         type = Shapefile.GetShapeType(fileName)
-        records = Shapefile.ReadAllFeatures(fileName).ToList()
+        ' The .dbf as the disk names it, in either case, as Windows finds it.
+        Dim table = IO.Path.GetFullPath(IO.Path.ChangeExtension(fileName, ".dbf"))
+        table = If(IO.Directory.GetFiles(IO.Path.GetDirectoryName(table)).FirstOrDefault(Function(name) String.Equals(name, table, StringComparison.OrdinalIgnoreCase)), table)
+        Using shp = IO.File.OpenRead(fileName), dbf = IO.File.OpenRead(table)
+            records = Shapefile.ReadAllFeatures(shp, dbf).ToList()
+        End Using
         current = 0
         Load()
     End Sub
@@ -119,7 +124,9 @@ Public Class ShapeFiles
                     options.AddDateField(field.FieldName)
             End Select
         Next
-        Using writer = Shapefile.OpenWrite(path, options)
+        ' The three files take the name given, with the case of its extension.
+        Dim upper = IO.Path.GetExtension(path) = IO.Path.GetExtension(path).ToUpperInvariant()
+        Using shp = IO.File.Create(path), shx = IO.File.Create(IO.Path.ChangeExtension(path, If(upper, ".SHX", ".shx"))), dbf = IO.File.Create(IO.Path.ChangeExtension(path, If(upper, ".DBF", ".dbf"))), writer = Shapefile.OpenWrite(shp, shx, dbf, Nothing, options)
             For Each record In records
                 writer.Geometry = record.Geometry
                 For Each field As ShapeField In ShapeFields.Take(ShapeFields.Defined)

@@ -48,9 +48,11 @@ Namespace ApplicationServices
 
         Public Shared ReadOnly Property DocumentManager As New DocumentCollection
 
-        ' Shows the form modally; the command goes on when it closes.
+        ' Shows the form modally; the command goes on when it closes, once the pending messages
+        ' have taken the closed window off the screen.
         Public Shared Function ShowModalDialog(ByVal formToShow As Form) As DialogResult
-            Return formToShow.ShowDialog()
+            ShowModalDialog = formToShow.ShowDialog()
+            System.Windows.Forms.Application.DoEvents()
         End Function
 
     End Class
