@@ -167,6 +167,8 @@ Public Class MEMORIALGERALTests
                        form.TXTCONFRONTANTE.Text = "Estrada Velha"
                        form.ComboBox1.SelectedIndex = 1
                        form.ComboBox2.SelectedIndex = 1
+                       form.ComboBox1.SelectedIndex = -1
+                       form.ComboBox2.SelectedIndex = -1
                    End Sub,
                    Sub(f) form.CMDSAIR.PerformClick())
         Assert.Equal("P-1", form.TXTPONTO.Text)
@@ -191,6 +193,14 @@ Public Class MEMORIALGERALTests
                                             choose("SIMPLES-SP1")
                                             Assert.Equal({"SIRGAS2000", "45", "4", "4"}, {form.TXT06.Text, form.TXT10.Text, form.ComboBox8.Text, form.ComboBox9.Text})
                                             Assert.False(form.TXT06.Enabled OrElse form.LBL81.Enabled)
+                                            choose("DER-PR")
+                                            Dim datum As Drawing.Rectangle = form.TXT06.Bounds
+                                            choose("SIMPLES-MG")
+                                            choose("DER-PR")
+                                            Assert.Equal(datum, form.TXT06.Bounds)
+                                            choose("SIMPLES-AM2")
+                                            choose("DER-PR")
+                                            Assert.True(form.LBL02.Visible AndAlso form.TXT02.Visible)
                                             For i As Integer = 0 To form.ComboBox10.Items.Count - 1
                                                 form.ComboBox10.SelectedIndex = i
                                             Next
@@ -235,6 +245,7 @@ Public Class MEMORIALGERALTests
         Dim form As FormMEMORIAL = Nothing
         Dialog.Run(Command(), Sub(f) form = f)
         Assert.Equal({"0°00'00,00""", "45°00'00,00""", "135°00'00,00""", "225°00'00,00""", "315°00'00,00"""}, Enumerable.Range(0, 5).Select(Function(i) form.FAZMT(i)))
+        Assert.Equal("11°00'00""S", form.FCDEGGMS(-10.99999, 0, "LAT"))
     End Sub
 
     Private Shared Sub HandOff(ByVal button As String)
@@ -254,14 +265,22 @@ Public Class MEMORIALGERALTests
         Next
     End Sub
 
-    <Fact>
-    Public Sub G8_QuadroAnaliticoComputesEachVertexAndTheFirstConvergence()
+    ''' <summary>The convergence that QUADRO ANALITICO stores for the square moved to a first vertex at x, y.</summary>
+    Private Shared Function Convergence(ByVal x As String, ByVal y As String) As String
         StoreSquare()
         Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
-            k.SetValue("VSXCOORDX0", "600000")
-            k.SetValue("VSXCOORDX4", "600000")
+            For Each i In {0, 4}
+                k.SetValue("VSXCOORDX" & i, x)
+                k.SetValue("VSXCOORDY" & i, y)
+            Next
         End Using
         HandOff("CMDQUADROANALITICO")
+        Return Stored("VSXCONVER")
+    End Function
+
+    <Fact>
+    Public Sub G8_QuadroAnaliticoComputesEachVertexAndTheFirstConvergence()
+        Convergence("600000", "7400000")
         Assert.Equal(4, Stored("VIXTIPO"))
         Assert.Equal({"45°0'00.000"" W", "0.99960000"}, {Stored("VSXLONGITUDE3"), Stored("VSXFESCALA3")})
         Assert.Equal("23°30'33.45", Left(Stored("VSXLATITUDE3"), 11))
@@ -270,10 +289,13 @@ Public Class MEMORIALGERALTests
         Dim lines = File.ReadAllLines(Dialog.Folder & "MEMORIAL0.MEM")
         Assert.Equal({"29-0.99960000", "31-45°0'00.000"" W"}, {lines(21 + 3 * 30 + 8), lines(21 + 3 * 30 + 10)})
         Assert.Equal(Stored("VSXCONVER"), Mid(lines(21 + 150 + 4), 4))
-        StoreSquare()
-        HandOff("CMDQUADROANALITICO")
-        Assert.Equal("-00°00'00.00", Left(Stored("VSXCONVER"), 12))
+        Assert.Equal("-00°00'00.00", Left(Convergence("500000", "7400000"), 12))
         Assert.Equal(Stored("VSXCONVER"), Mid(File.ReadAllLines(Dialog.Folder & "MEMORIAL0.MEM")(21 + 150 + 4), 4))
+        Assert.Equal("+00°23'26.5", Left(Convergence("400000", "7400000"), 11))
+        ' North of the equator (the fixed hemisphere S puts its northings above 10,000,000 m) the
+        ' same distance gives the same size, the sign turned.
+        Dim south As String = Convergence("600000", "9950000"), north As String = Convergence("600000", "10050000")
+        Assert.Equal({"-", "+", Mid(south, 2)}, {Left(south, 1), Left(north, 1), Mid(north, 2)})
     End Sub
 
     <Fact>

@@ -121,26 +121,26 @@ Public Class MEMORIALINCRATests
         Return lines.ToArray()
     End Function
 
-    Private Shared Function Open(ByVal lines As String()) As FormMEMORIAL
+    ''' <summary>Opens the lines as a .MEM with ABRIR DADOS, then checks the form while it is still open.</summary>
+    Private Shared Sub Open(ByVal lines As String(), ByVal check As Action(Of FormMEMORIAL))
         Dim name As String = Dialog.Folder & "aberto.MEM"
         File.WriteAllLines(name, lines)
-        Dim form As FormMEMORIAL = Nothing
         Dim run As New Dialog
         run.Files.Enqueue(name)
-        run.Start(Command(), Click("CMDABRIRDADOS"), Sub(f) form = f)
-        Return form
-    End Function
+        run.Start(Command(), Click("CMDABRIRDADOS"), Sub(f) check(f))
+    End Sub
 
     <Fact>
     Public Sub I3_AbrirReadsThe00StarLayout()
-        Dim form As FormMEMORIAL = Open(IncraLayout())
-        Assert.Equal({"9501234", "Fazenda Rio Verde", "Gleba 7", "123.456.789-00", "CNS1", "INC1", "Carlos"}, {form.TXTCODIGO.Text, form.TXTIMOVEL.Text, form.TXTCOMARCA.Text, form.TXTCPFCNPJ.Text, form.TXTCNS.Text, form.TXTCINCRA.Text, form.TXTRESPONSAVEL.Text})
-        Assert.Equal({"51", "5000", "A2", "V", "S", "SAD-69"}, {form.ComboBox4.Text, form.ComboBox5.Text, form.ComboBox6.Text, form.ComboBox1.Text, form.ComboBox3.Text, form.ComboBox7.Text})
-        Assert.Equal({"-1", "1", "2", "4", "1"}, {form.ComboBox11.Text, form.ComboBox12.Text, form.ComboBox13.Text, form.ComboBox14.Text, form.ComboBox15.Text})
-        Assert.Equal(2, Dialog.PrivateField(form, "XSGL"))
-        Assert.Equal(2, form.LBPONTOS.Items.Count)
-        Assert.Contains("Vizinho 1", form.LBPONTOS.Items(1).ToString())
-        Assert.Contains("790,0", form.LBPONTOS.Items(1).ToString())
+        Open(IncraLayout(), Sub(form)
+                                Assert.Equal({"9501234", "Fazenda Rio Verde", "Gleba 7", "123.456.789-00", "CNS1", "INC1", "Carlos"}, {form.TXTCODIGO.Text, form.TXTIMOVEL.Text, form.TXTCOMARCA.Text, form.TXTCPFCNPJ.Text, form.TXTCNS.Text, form.TXTCINCRA.Text, form.TXTRESPONSAVEL.Text})
+                                Assert.Equal({"51", "5000", "A2", "V", "S", "SAD-69"}, {form.ComboBox4.Text, form.ComboBox5.Text, form.ComboBox6.Text, form.ComboBox1.Text, form.ComboBox3.Text, form.ComboBox7.Text})
+                                Assert.Equal({"-1", "1", "2", "4", "1"}, {form.ComboBox11.Text, form.ComboBox12.Text, form.ComboBox13.Text, form.ComboBox14.Text, form.ComboBox15.Text})
+                                Assert.Equal(2, Dialog.PrivateField(form, "XSGL"))
+                                Assert.Equal(2, form.LBPONTOS.Items.Count)
+                                Assert.Contains("Vizinho 1", form.LBPONTOS.Items(1).ToString())
+                                Assert.Contains("790,0", form.LBPONTOS.Items(1).ToString())
+                            End Sub)
     End Sub
 
     <Fact>
@@ -152,20 +152,23 @@ Public Class MEMORIALINCRATests
         Next
         lines.AddRange({"51-", "52-", "53-", "54-", "55-", "56-WGS-84", "57-2", "58-", "59-", "60-", "61-2", "62-1", "63-2", "64-", "65-"})
         lines.AddRange(Enumerable.Range(66, 25).Select(Function(n) n & "-"))
-        Dim form As FormMEMORIAL = Open(lines.ToArray())
-        Assert.Equal({"Sitio Novo", "Maria", "45", "WGS-84", "2", "1", "2", "3", "3"}, {form.TXTIMOVEL.Text, form.TXTPROPRIETARIO.Text, form.ComboBox4.Text, form.ComboBox7.Text, form.ComboBox11.Text, form.ComboBox12.Text, form.ComboBox13.Text, form.ComboBox14.Text, form.ComboBox15.Text})
-        Assert.Equal(2, form.LBPONTOS.Items.Count)
-        Assert.Contains("Rio Claro 1", form.LBPONTOS.Items(1).ToString())
-        Assert.Equal({"250.5", "3", "7"}, {Trim(Dialog.PrivateField(form, "XDISTANCIA")(1)), Trim(Dialog.PrivateField(form, "XRAIO")(1)), Dialog.PrivateField(form, "XCOMP")(1)})
+        Open(lines.ToArray(), Sub(form)
+                                  Assert.Equal({"Sitio Novo", "Maria", "45", "WGS-84", "2", "1", "2", "3", "3"}, {form.TXTIMOVEL.Text, form.TXTPROPRIETARIO.Text, form.ComboBox4.Text, form.ComboBox7.Text, form.ComboBox11.Text, form.ComboBox12.Text, form.ComboBox13.Text, form.ComboBox14.Text, form.ComboBox15.Text})
+                                  Assert.Equal(2, form.LBPONTOS.Items.Count)
+                                  Assert.Contains("Rio Claro 1", form.LBPONTOS.Items(1).ToString())
+                                  Assert.Equal({"250.5", "3", "7"}, {Trim(Dialog.PrivateField(form, "XDISTANCIA")(1)), Trim(Dialog.PrivateField(form, "XRAIO")(1)), Dialog.PrivateField(form, "XCOMP")(1)})
+                              End Sub)
     End Sub
 
     <Fact>
     Public Sub I3_AbrirReadsThe01Layout()
-        Dim form As FormMEMORIAL = Open({"01-", "02-Chacara Velha", "03-Pedro", "04-Jatai", "05-GO", "06-Gleba 2", "07-77", "11-57", "12-10000", "13-A4H", "19-1", "20-1", "21-1", "22-ABCDM-001", "23-12.5", "24-", "25-500000", "26-8200000", "27-", "28-Vizinho", "29-", "30-", "31-", "41-01/02/2003", "42-100", "43-0.01", "44-12.5", "51-", "52-", "53-", "54-", "55-", "56-", "57-1", "58-", "59-", "60-3", "61-4 1", "71-Rita"})
-        Assert.Equal({"Chacara Velha", "Gleba 2", "57", "10000", "A4H", "Córrego Alegre", "Rita"}, {form.TXTIMOVEL.Text, form.TXTCOMARCA.Text, form.ComboBox4.Text, form.ComboBox5.Text, form.ComboBox6.Text, form.ComboBox7.Text, form.TXTRESPONSAVEL.Text})
-        Assert.Equal({"1", "3", "4"}, {form.ComboBox11.Text, form.ComboBox12.Text, form.ComboBox13.Text})
-        Assert.Single(form.LBPONTOS.Items)
-        Assert.Contains("Vizinho", form.LBPONTOS.Items(0).ToString())
+        Dim lines = {"01-", "02-Chacara Velha", "03-Pedro", "04-Jatai", "05-GO", "06-Gleba 2", "07-77", "11-57", "12-10000", "13-A4H", "19-1", "20-1", "21-1", "22-ABCDM-001", "23-12.5", "24-", "25-500000", "26-8200000", "27-", "28-Vizinho", "29-", "30-", "31-", "41-01/02/2003", "42-100", "43-0.01", "44-12.5", "51-", "52-", "53-", "54-", "55-", "56-", "57-1", "58-", "59-", "60-3", "61-4 1", "71-Rita"}
+        Open(lines, Sub(form)
+                        Assert.Equal({"Chacara Velha", "Gleba 2", "57", "10000", "A4H", "Córrego Alegre", "Rita"}, {form.TXTIMOVEL.Text, form.TXTCOMARCA.Text, form.ComboBox4.Text, form.ComboBox5.Text, form.ComboBox6.Text, form.ComboBox7.Text, form.TXTRESPONSAVEL.Text})
+                        Assert.Equal({"1", "3", "4"}, {form.ComboBox11.Text, form.ComboBox12.Text, form.ComboBox13.Text})
+                        Assert.Single(form.LBPONTOS.Items)
+                        Assert.Contains("Vizinho", form.LBPONTOS.Items(0).ToString())
+                    End Sub)
     End Sub
 
     <Fact>

@@ -20,8 +20,9 @@ Public Class ClassMEMORIAL
 
         Dim FORMPRINCIPAL As New FormMEMORIAL
         ' ShowModalDialog parents the form to AutoCAD's main window and blocks this command until
-        ' the form closes.
+        ' the form closes; a closed modal form still holds its window resources until disposed.
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(FORMPRINCIPAL)
+        FORMPRINCIPAL.Dispose()
 
     End Sub
 

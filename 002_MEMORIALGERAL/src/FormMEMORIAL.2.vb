@@ -218,6 +218,8 @@ Partial Public Class FormMEMORIAL
 		' XLPONTO and ComboBox1 share indexes, so the first letter of the chosen entry is the type
 		' code; e.g. "P-Ponto" turns "M12" into "P12".
 		X9 = ComboBox1.SelectedIndex
+		' Typed text that matches no entry has no type letter, and the point is left as it is.
+		If X9 < 0 Then Exit Sub
 		XL = VB.Mid(XLPONTO(X9), 1, 1)
 		TXTPONTO.Text = XL & VB.Mid(TXTPONTO.Text, 2)
 		XPONTO(ILBP) = TXTPONTO.Text
@@ -237,6 +239,7 @@ Partial Public Class FormMEMORIAL
 		' XLSITUA and XLSITUAX share indexes; the chosen label picks the matching phrase, whose
 		' XXXX and FULANOXXXX are placeholders to edit.
 		X9 = ComboBox2.SelectedIndex
+		If X9 < 0 Then Exit Sub
 		TXTSITUACAO.Text = XLSITUAX(X9)
 	End Sub
 	

@@ -2,10 +2,10 @@ Partial Public Class FormMEMORIAL
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Rebuilds the input layout each time a template is picked in ComboBox10. Each branch sets
-    ''' only the controls it names. Every other label, box, width, position, caption and precision
-    ''' keeps what the previously chosen template left, so the final form depends on the order in
-    ''' which templates were picked.
+    ''' Rebuilds the input layout each time a template is picked in ComboBox10. Every template but
+    ''' *OUTROS* starts from the fields of the two data boxes as the designer placed them: each one
+    ''' shown, at its place and size, its caption enabled. Each branch then sets only the controls
+    ''' it names; captions and precision keep what the previously chosen template left.
     ''' </summary>
     Private Sub ComboBox10_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox10.SelectedIndexChanged
         Dim MODELOIMOVEL As String
@@ -14,6 +14,21 @@ Partial Public Class FormMEMORIAL
         ' "DER-PR" padded to 12 and followed by a description, the key is "DER-PR". An empty
         ' selection gives "" and falls to Case Else.
         MODELOIMOVEL = Trim(Mid(ComboBox10.Text, 1, 12))
+        If MODELOIMOVEL <> "*OUTROS*" Then
+            If CtrlCampos Is Nothing Then
+                CtrlCampos = New List(Of ControlPlaces)
+                For Each CtrlBox As Control In {GRBOX_GERAL, GRBOX1}
+                    For Each CtrlControl As Control In CtrlBox.Controls
+                        CtrlCampos.Add(New ControlPlaces With {.Contrl = CtrlControl, .Left = CtrlControl.Left, .Top = CtrlControl.Top, .Width = CtrlControl.Width, .Height = CtrlControl.Height})
+                    Next
+                Next
+            End If
+            For Each CtrlCampo As ControlPlaces In CtrlCampos
+                CtrlCampo.Contrl.SetBounds(CtrlCampo.Left, CtrlCampo.Top, CtrlCampo.Width, CtrlCampo.Height)
+                CtrlCampo.Contrl.Visible = True
+                If TypeOf CtrlCampo.Contrl Is Label Then CtrlCampo.Contrl.Enabled = True
+            Next
+        End If
         Select Case MODELOIMOVEL
             ' Only shows a message. The form stays exactly as the previous template set it.
             Case "*OUTROS*"
@@ -38,8 +53,7 @@ Partial Public Class FormMEMORIAL
                 TXT10.Visible = True
                 TXT10.Enabled = True
                 ' In this row each label sits 17 pixels above its box (label y 85, box y 102).
-                ' TXT10's width is not set here, so it keeps the width from the template shown
-                ' before.
+                ' TXT10's width is not set here, so it keeps the designer's.
                 TXT10.Location = New Point(380, 102)
                 LBL10.Location = New Point(380, 85)
                 LBL09.Text = "Extensão"
@@ -123,8 +137,8 @@ Partial Public Class FormMEMORIAL
                 NCDC = 4
                 ComboBox8.Text = XLNCDD(NCDD)
                 ComboBox9.Text = XLNCDC(NCDC)
-            ' LBL10's visibility and caption are not set here, and TXT10 gets no default, so both
-            ' carry over from the previous template.
+            ' LBL10's caption is not set here, and TXT10 gets no default, so both carry over from
+            ' the previous template.
             Case "CARTORIO-CE"
                 LBL06.Text = "Datum"
                 TXT06.Width = 70
@@ -463,8 +477,8 @@ Partial Public Class FormMEMORIAL
                 ComboBox8.Text = XLNCDD(NCDD)
                 ComboBox9.Text = XLNCDC(NCDC)
             Case "SIMPLES-AM2"
-                ' TXT02 and TXT05 are hidden rather than relabelled. Only CARTORIO-RN and
-                ' CARTORIO-PI set them visible again.
+                ' TXT02 and TXT05 are hidden rather than relabelled. The next template shows them
+                ' again.
                 LBL02.Visible = False
                 TXT02.Visible = False
                 LBL03.Text = "Interessado"
@@ -592,9 +606,7 @@ Partial Public Class FormMEMORIAL
             Case "DNIT-BA"
                 LBL02.Text = "Propriedade"
                 TXT02.Width = 400
-                ' TXT06 is set visible again only by CARTORIO-RN, CARTORIO-PI, SIMPLES-AM1 and
-                ' SIMPLES-AM2. TXT07 is set visible again only by CARTORIO-PI, SIMPLES-AM1 and
-                ' SIMPLES-MG.
+                ' The next template shows TXT06 and TXT07 again.
                 LBL06.Visible = False
                 TXT06.Visible = False
                 LBL07.Visible = False
@@ -637,8 +649,7 @@ Partial Public Class FormMEMORIAL
                 LBL18.Visible = True
                 TXT18.Visible = True
 
-                ' The enabled state of LBL81 to LBL84 and the decimal places are not set here, so
-                ' both carry over.
+                ' The decimal places are not set here, so they carry over.
                 CMDSELECIONARLIMITES.Enabled = False
                 TXT81.Enabled = False
                 TXT82.Enabled = False
@@ -674,8 +685,7 @@ Partial Public Class FormMEMORIAL
                 If TXT10.Text = "" Then
                     TXT10.Text = "45"
                 End If
-                ' TXT10 is narrowed to 25 here. Templates that later place it at x 380 without
-                ' setting a width keep these 25 pixels.
+                ' TXT10 is narrowed to 25 here.
                 TXT10.Width = 25
                 LBL10.Visible = True
                 TXT10.Visible = True
@@ -699,8 +709,8 @@ Partial Public Class FormMEMORIAL
             Case "SIMPLES-1"
                 LBL02.Text = "Imovel"
                 TXT02.Width = 400
-                ' Only captions, TXT09's visibility and widths change. TXT10's visibility,
-                ' position and any 45 left by an earlier template stay.
+                ' Only captions, TXT09's visibility and widths change. TXT10 stays where the
+                ' designer placed it, with any 45 left by an earlier template.
                 LBL10.Text = "CCIR"
                 TXT10.Width = 60
                 LBL09.Text = "ITR"

@@ -26,7 +26,8 @@ Partial Public Class FormMEMORIAL
         ComboBox33.Items.AddRange(XLCONFRO)
 
         ' ILBP is captured before the text boxes are filled, so their TextChanged handlers write
-        ' back to the newly selected row.
+        ' back to the newly selected row. A list left with no selection keeps the last row.
+        If LBPONTOS.SelectedIndex < 0 Then Exit Sub
         ILBP = LBPONTOS.SelectedIndex
 
         TXTPONTO.Text = XPONTO(ILBP)
@@ -275,30 +276,33 @@ Partial Public Class FormMEMORIAL
         If Not File.Exists(NOMEARQ) Then Exit Sub
 
         ' File number 2 stays open across LER_DADOSX_NOVO and LER_DADOSX_VELHO, which both read
-        ' from it, and is closed only once they return.
+        ' from it, and is closed once they return, also when a short or broken file stops them.
         FileOpen(2, NOMEARQ, OpenMode.Input)
+        Try
 
-        X01 = LineInput(2)
+            X01 = LineInput(2)
 
-        ' The first line decides the reader. Only these four markers select the newer layout, and
-        ' "00**G" loads without a message. Any other first line is taken as the older layout with
-        ' its first three characters dropped.
-        If X01 = "00**" Or X01 = "00**I" Or X01 = "00**G" Or X01 = "00**U" Then
+            ' The first line decides the reader. Only these four markers select the newer layout,
+            ' and "00**G" loads without a message. Any other first line is taken as the older
+            ' layout with its first three characters dropped.
+            If X01 = "00**" Or X01 = "00**I" Or X01 = "00**G" Or X01 = "00**U" Then
 
-            If X01 = "00**" Or X01 = "00**I" Then MsgBox("ARQUIVO MEMORIAL INCRA")
-            If X01 = "00**U" Then MsgBox("ARQUIVO MEMORIAL URBANO")
+                If X01 = "00**" Or X01 = "00**I" Then MsgBox("ARQUIVO MEMORIAL INCRA")
+                If X01 = "00**U" Then MsgBox("ARQUIVO MEMORIAL URBANO")
 
-            LER_DADOSX_NOVO()
+                LER_DADOSX_NOVO()
 
-        Else
+            Else
 
-            X01 = Mid(X01, 4)
+                X01 = Mid(X01, 4)
 
-            LER_DADOSX_VELHO()
+                LER_DADOSX_VELHO()
 
-        End If
+            End If
 
-        FileClose(2)
+        Finally
+            FileClose(2)
+        End Try
 
     End Sub
     Private Sub LER_DADOSX_NOVO()

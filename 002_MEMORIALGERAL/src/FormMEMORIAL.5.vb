@@ -24,10 +24,10 @@ Partial Public Class FormMEMORIAL
 
         Dim DADO As String
         ' The first line is read before the loop so that each pass handles one line and then reads
-        ' the next.
+        ' the next, until the last line has been handled.
         DADO = LineInput(2)
 
-        While Not EOF(2)
+        Do
 
             Dim LIXO As String
             ' Mid is 1-based, so this takes the first two characters, the record code.
@@ -93,10 +93,10 @@ Partial Public Class FormMEMORIAL
                         XVERTICE(I) = Mid(X21, 4)
                         XPONTO(I) = Mid(X22, 4)
                         ' The distance line carries three fixed-column fields: distance in columns
-                        ' 4 to 20, radius from column 21, and arc length from column 36.
+                        ' 4 to 20, radius in 21 to 40, and arc length from column 41.
                         XDISTANCIA(I) = Mid(X23, 4, 17)
                         XRAIO(I) = Mid(X23, 21, 20)
-                        XCOMP(I) = Mid(X23, 36)
+                        XCOMP(I) = Mid(X23, 41)
                         XAZIMUTE(I) = Mid(X24, 4)
                         XCOORDX(I) = Mid(X25, 4)
                         XCOORDY(I) = Mid(X26, 4)
@@ -169,9 +169,10 @@ Partial Public Class FormMEMORIAL
                 X84 = Mid(DADO, 4)
             Else : Console.WriteLine("***NADA ***")
             End If
-            ' Reads the next line last, so the EOF test covers the line just read.
+            ' Reads the next line last, once the line just handled was not the file's last.
+            If EOF(2) Then Exit Do
             DADO = LineInput(2)
-        End While
+        Loop
 
         'ATUALIZA OS COMBOBOX 
         TXT02.Text = X02

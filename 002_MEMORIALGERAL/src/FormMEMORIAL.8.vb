@@ -19,26 +19,26 @@ Partial Public Class FormMEMORIAL
         Dim EF As Double, DD As Double, CY As Double, VMC As Double
 
         ' Any IDATUM outside 0 to 3 leaves BAB at 0, so UU and DDD become infinite or NaN instead
-        ' of raising an error.
+        ' of raising an error. Each datum's ellipsoid takes its own flattening EF.
         If IDATUM = 0 Then
             BAB = 6378160 'semi-eixo SAD-69
-
+            EF = 0.003352891869237217 'achatamento
         End If
 
         If IDATUM = 1 Then
             BAB = 6378388
+            EF = 1 / 297.00074502
         End If
 
         If IDATUM = 2 Then
             BAB = 6378137 'semi-eixo Sirgas-2k
+            EF = 1 / 298.257223563
         End If
 
         If IDATUM = 3 Then
             BAB = 6378137
+            EF = 1 / 298.257222101
         End If
-
-        ' One flattening serves all four datums. Only the semi-major axis follows IDATUM.
-        EF = 0.003352891869237217 'achatamento
 
         ' Val reads leading digits with "." as decimal mark whatever the culture: "7400000,5"
         ' gives 7400000 and empty text gives 0.
@@ -187,13 +187,13 @@ Partial Public Class FormMEMORIAL
             LONGDEC = LONGS + LONGR + (LONGM - (1 + Int(LONGM))) * 100 / 3600 'lon
         Else
             LONGR = Int(LONGM) / 60
-            LONGDEC = LONGS + LONGR + (Int(LONGM) - LONGM) * 100 / 3600 'lon
+            LONGDEC = LONGS + LONGR + (LONGM - Int(LONGM)) * 100 / 3600 'lon
         End If
 
         COEFC = 0.234375 * EE4 + 0.41015625 * EE6 + 0.538330078125 * EE8 + 0.63446044921875 * EE10
         COEFD = 0.068359375 * EE6 + 0.15380859375 * EE8 + 0.23792266845703125 * EE10
         COEFE = 0.01922607421875 * EE8 + 0.0528717041015625 * EE10
-        COEFF = 0.00487518310546875 * EE10
+        COEFF = 0.00528717041015625 * EE10
 
         If LC < 0 Then LATS = Fix(LC) Else LATS = Int(LC)
         LATM = (LC - LATS) * 100
@@ -202,7 +202,7 @@ Partial Public Class FormMEMORIAL
             LATDEC = LATS + LATR + (LATM - (1 + Int(LATM))) * 100 / 3600 'lat
         Else
             LATR = Int(LATM) / 60
-            LATDEC = LATS + LATR + (Int(LATM) - LATM) * 100 / 3600 'lat
+            LATDEC = LATS + LATR + (LATM - Int(LATM)) * 100 / 3600 'lat
         End If
 
         ' Repeats the longitude unpacking, so LONGDEC2 always equals LONGDEC.
@@ -213,7 +213,7 @@ Partial Public Class FormMEMORIAL
             LONGDEC2 = LONGS2 + LONGR2 + (LONGM2 - (1 + Int(LONGM2))) * 100 / 3600 'lon
         Else
             LONGR2 = Int(LONGM2) / 60
-            LONGDEC2 = LONGS2 + LONGR2 + (Int(LONGM2) - LONGM2) * 100 / 3600 'lon
+            LONGDEC2 = LONGS2 + LONGR2 + (LONGM2 - Int(LONGM2)) * 100 / 3600 'lon
         End If
 
         '...Raio de curvatura da normal
@@ -237,12 +237,12 @@ Partial Public Class FormMEMORIAL
             LATDEC2 = LATS2 + LATR2 + (LATM2 - (1 + Int(LATM2))) * 100 / 3600 'lat
         Else
             LATR2 = Int(LATM2) / 60
-            LATDEC2 = LATS2 + LATR2 + (Int(LATM2) - LATM2) * 100 / 3600 'lat
+            LATDEC2 = LATS2 + LATR2 + (LATM2 - Int(LATM2)) * 100 / 3600 'lat
         End If
 
         NT3 = 5.5245825495862E-22 * RN * Math.Sin(RADIANOS(LATDEC * Math.Sign(LATDEC))) * Math.Cos(RADIANOS(LATDEC * Math.Sign(LATDEC))) ^ 3 / 24 * (5 - Math.Tan(RADIANOS(LATDEC * Math.Sign(LATDEC))) ^ 2 + 9 * ARCENT * Math.Cos(RADIANOS(LATDEC * Math.Sign(LATDEC))) ^ 2 + 4 * ARCENT ^ 2 * Math.Cos(RADIANOS(LATDEC * Math.Sign(LATDEC))) ^ 4) * 0.9996 * 1.0E+16 * ((LONGDEC - VMC) * 3600 * 0.0001 * Math.Sign((LONGDEC - VMC) * 3600 * 0.0001)) ^ 4
 
-        NT4 = 1.29852166793243E-32 * RN * (Math.Sin(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) * (Math.Cos(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) ^ 5 / 720) * (61 - 58 * Math.Tan(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) ^ 2 + Math.Tan(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) ^ 4 + 270 * ARCENT * Math.Cos(LATDEC2 * Math.Sign(LATDEC2)) ^ 2 - 330 * ARCENT * Math.Sin(LATDEC2 * Math.Sign(LATDEC2)) ^ 2) * 0.9996 * 1.0E+24) * (0.0001 * (VMC * Math.Sign(VMC) - LONGDEC2 * Math.Sign(LONGDEC2)) * 3600 * Math.Sign(0.0001 * (LONGDEC2 * Math.Sign(VMC) - VMC * Math.Sign(LONGDEC2)) * 3600)) ^ 6
+        NT4 = 1.29852166793243E-32 * RN * (Math.Sin(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) * (Math.Cos(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) ^ 5 / 720) * (61 - 58 * Math.Tan(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) ^ 2 + Math.Tan(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) ^ 4 + 270 * ARCENT * Math.Cos(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) ^ 2 - 330 * ARCENT * Math.Sin(RADIANOS(LATDEC2 * Math.Sign(LATDEC2))) ^ 2) * 0.9996 * 1.0E+24) * (0.0001 * (VMC * Math.Sign(VMC) - LONGDEC2 * Math.Sign(LONGDEC2)) * 3600 * Math.Sign(0.0001 * (LONGDEC2 * Math.Sign(VMC) - VMC * Math.Sign(LONGDEC2)) * 3600)) ^ 6
 
         NORTE = NT1 + NT2 + NT3 + NT4
 
@@ -287,19 +287,20 @@ Partial Public Class FormMEMORIAL
         CONV1 = Math.Tan(FI) / (RN1 * SEN1S * 0.9996) * ESTE
         CONVG = (CONV3 + CONV2 + CONV1) / 3600
 
-        ' Abs drops the sign, so CONVDMS is always zero or negative.
+        ' The series gives the size only. The sign follows the side of the meridian and the
+        ' hemisphere: east of it in the south, or west of it in the north, is negative.
         CONVABS = Math.Abs(CONVG)
         If CONVABS < 0 Then CONVGR = (1 + Int(CONVABS)) Else CONVGR = Int(CONVABS)
         CONVMIN = (CONVABS - CONVGR) * 60
         CONVMINI = Int(CONVMIN)
         CONVSEG = Math.Abs(Int(CONVMIN) - CONVMIN) * 60
         CONVSEGD = CONVSEG / 10000
-        ' Packed as DD.MMSSss: 0.5125° gives CONVGR 0, CONVMINI 30 and CONVSEG 45, so CONVDMS =
-        ' -0.3045.
-        CONVDMS = -(CONVMINI / 100 + CONVGR + CONVSEGD)
+        ' Packed as DD.MMSSss: 0.5125° east of the meridian in the south gives CONVGR 0, CONVMINI
+        ' 30 and CONVSEG 45, so CONVDMS = -0.3045.
+        CONVDMS = (CONVMINI / 100 + CONVGR + CONVSEGD) * Math.Sign(LONGDEC - VMC) * Math.Sign(LATDEC)
         VCONV = CONVDMS
 
-        VCM = Format(VCONV, "#00.000000;-#00.000000;-00.000000")
+        VCM = Format(VCONV, "+#00.000000;-#00.000000;-00.000000")
         ' The slices assume a sign (zero takes one from the format's third section), two degree
         ' digits and one separator. "-00.304500" yields "-00" and "30", with seconds rebuilt from
         ' CONVSEGD: -00°30'45.00" plus a trailing space.
@@ -434,14 +435,14 @@ Partial Public Class FormMEMORIAL
         If NCD = 3 Then SEGS2 = Format(Math.Abs(SEGUNDOSA), "00.000")
         If NCD = 4 Then SEGS2 = Format(Math.Abs(SEGUNDOSA), "00.0000")
 
-        ' Matches the NCD = 0 pattern: 10.99999 gives 59.964", which formats as "60". That carries
-        ' to minutes 60, written "00", and degrees 11.
-        If SEGS2 = "60" Then
-            SEGS2 = "00"
-            MINSTR = Format(Math.Abs(MINUTOSA + 1), "00")
+        ' Seconds that round up to 60, with any number of decimals, carry away from zero: 10.99999
+        ' gives 59.964", which formats as "60", then minutes 60, written "00", and degrees 11.
+        If Mid(SEGS2, 1, 2) = "60" Then
+            SEGS2 = "00" & Mid(SEGS2, 3)
+            MINSTR = Format(Math.Abs(MINUTOSA) + 1, "00")
             If MINSTR = "60" Then
                 MINSTR = "00"
-                ANGSTR = Math.Abs(GRAUSA + 1)
+                ANGSTR = Math.Abs(GRAUSA) + 1
             End If
         End If
 

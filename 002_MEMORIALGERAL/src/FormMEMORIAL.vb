@@ -184,4 +184,8 @@ Partial Public Class FormMEMORIAL
     ''' Nothing until it is ReDim'd, so indexing it first throws.
     ''' </summary>
     Dim CtrlPos() As ControlPlaces
+    ''' <summary>
+    ''' The fields of the two data boxes where the designer placed them, kept at the first template.
+    ''' </summary>
+    Dim CtrlCampos As List(Of ControlPlaces)
 End Class

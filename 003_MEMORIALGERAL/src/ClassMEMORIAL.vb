@@ -19,7 +19,8 @@ Public Class ClassMEMORIAL
     Public Sub NewCmd1()
         Dim MyForm As New FormMEMORIAL
         ' AutoCAD's own modal call parents the form to the drawing window and blocks until it
-        ' closes.
+        ' closes; a closed modal form still holds its window resources until disposed.
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(MyForm)
+        MyForm.Dispose()
     End Sub
 End Class

@@ -82,7 +82,7 @@ Partial Public Class FormMEMORIAL
         PCE22 = ((0.01922607421875 * ((Sqrt((PCD20 ^ 2) - (PCD21 ^ 2)) / PCD20) ^ 8) + _
                 0.0528717041015625 * ((Sqrt((PCD20 ^ 2) - (PCD21 ^ 2)) / PCD20) ^ 10)))
 
-        PCF22 = ((0.00487518310546875 * ((Sqrt((PCD20 ^ 2) - (PCD21 ^ 2)) / PCD20) ^ 10)))
+        PCF22 = ((0.00528717041015625 * ((Sqrt((PCD20 ^ 2) - (PCD21 ^ 2)) / PCD20) ^ 10)))
 
         Dim PCG22, PCH22, PCI22, PCJ22, PCK22 As Double
         PCG22 = PCB22 * PCD20 * (1 - ((PCD20 ^ 2 - PCD21 ^ 2) / PCD20 ^ 2)) / 2
@@ -129,9 +129,9 @@ Partial Public Class FormMEMORIAL
         'relação cossecante em radianos
         PCC25 = Math.Tan(RADIANOS(MIL5) * Math.Sign(MIL5)) / (720 * (PCD20 / Sqrt(1 - (PCD20 ^ 2 - PCD21 ^ 2) / (PCD20 ^ 2) * (Sin(RADIANOS(MIL5)) ^ 2))) ^ 6 * Sin(RADIANOS(0.000277777777777777))) * _
         (61 + (90 * (Math.Tan(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 2)) + (45 * (Math.Tan(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 4)) + _
-        (107 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21 ^ 2) ^ 2 * (Cos(RADIANOS(MIL5) * Math.Sign(MIL5))) ^ 2) - _
-        (162 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21 ^ 2) ^ 2 * (Sin(RADIANOS(MIL5) * Math.Sign(MIL5))) ^ 2) - _
-        (45 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21 ^ 2) ^ 2 * (Math.Tan(RADIANOS(MIL5) * Math.Sign(MIL5))) ^ 2 * (Sin(RADIANOS(MIL5) * Math.Sign(MIL5))) ^ 2)) * (1.0024033635872278) * (10 ^ 36)
+        (107 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21) ^ 2 * (Cos(RADIANOS(MIL5) * Math.Sign(MIL5))) ^ 2) - _
+        (162 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21) ^ 2 * (Sin(RADIANOS(MIL5) * Math.Sign(MIL5))) ^ 2) - _
+        (45 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21) ^ 2 * (Math.Tan(RADIANOS(MIL5) * Math.Sign(MIL5))) ^ 2 * (Sin(RADIANOS(MIL5) * Math.Sign(MIL5))) ^ 2)) * (1.0024033635872278) * (10 ^ 36)
 
         PCD23 = Math.Tan(RADIANOS(MIL5) * Math.Sign(MIL5)) / (2 * (PCD20 / Sqrt(1 - (PCD20 ^ 2 - PCD21 ^ 2) / (PCD20 ^ 2) * Sin(RADIANOS(MIL5)) ^ 2)) ^ 2 * Sin(RADIANOS(0.000277777777777777))) * _
         (1 + (PCD20 ^ 2 - PCD21 ^ 2) / (PCD21 ^ 2) * Cos(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 2) * (1.0008004802561281) * (10 ^ 12)
@@ -140,10 +140,10 @@ Partial Public Class FormMEMORIAL
         Dim PCG23 As Double
         PCG23 = Math.Tan(RADIANOS(MIL5) * Math.Sign(MIL5)) / (24 * (PCD20 / Sqrt(1 - (PCD20 ^ 2 - PCD21 ^ 2) / (PCD20 ^ 2) * Sin(RADIANOS(MIL5)) ^ 2)) ^ 4 * Sin(RADIANOS(0.000277777777777777))) * _
         (5 + (3 * Math.Tan(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 2) + _
-        (6 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21 ^ 2) ^ 2 * Cos(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 2) - _
-        (6 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21 ^ 2) ^ 2 * Sin(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 2) - _
-        (3 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21 ^ 2) ^ 4 * Cos(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 4) - _
-        (9 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21 ^ 2) ^ 4 * Cos(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 4 * _
+        (6 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21) ^ 2 * Cos(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 2) - _
+        (6 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21) ^ 2 * Sin(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 2) - _
+        (3 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21) ^ 4 * Cos(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 4) - _
+        (9 * (Sqrt(PCD20 ^ 2 - PCD21 ^ 2) / PCD21) ^ 4 * Cos(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 4 * _
         Sin(RADIANOS(MIL5) * Math.Sign(MIL5)) ^ 2)) * _
         (1.0016016012808964) * (10 ^ 24)
 
@@ -300,15 +300,15 @@ Partial Public Class FormMEMORIAL
         If NCD = 4 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00.0000")
         If NCD = 5 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00.00000")
         If NCD = 6 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00.000000")
-        ' Seconds that round up to "60" are carried into the minutes and degrees. For example,
-        ' 10.99999 with NCD 0 gives 10, 59 and 59.964, which formats as "60", so the result
-        ' becomes 11°00'00".
-        If ZWSEG = "60" Then
-            ZWSEG = "00"
-            ZWMIN = Format(CDbl(Math.Abs(ZMIN + 1)), "00")
+        ' Seconds that round up to "60", with any number of decimals, are carried away from zero
+        ' into the minutes and degrees. For example, 10.99999 or -10.99999 with NCD 0 gives 59.964
+        ' seconds, which formats as "60", so the result becomes 11°00'00".
+        If Mid(ZWSEG, 1, 2) = "60" Then
+            ZWSEG = "00" & Mid(ZWSEG, 3)
+            ZWMIN = Format(CDbl(Math.Abs(ZMIN) + 1), "00")
             If ZWMIN = "60" Then
                 ZWMIN = "00"
-                ZWDEG = Math.Abs(ZDEG + 1)
+                ZWDEG = Math.Abs(ZDEG) + 1
             End If
         End If
         ' NCD −1 drops the seconds and their mark. Chr(34) is the double quote used as the seconds

@@ -55,7 +55,7 @@ Partial Public Class FormMEMORIAL
         V1109 = (15 / 64 * D47 ^ 4) + (105 / 256 * D47 ^ 6) + (2205 / 4096 * D47 ^ 8) + (10395 / 16384 * D47 ^ 10)
         V1110 = (35 / 512 * D47 ^ 6) + (315 / 2048 * D47 ^ 8) + (31185 / 131072 * D47 ^ 10)
         V1113 = (315 / 16384 * D47 ^ 8) + (3465 / 65536 * D47 ^ 10)
-        V1119 = (639 / 131072 * D47 ^ 10)
+        V1119 = (693 / 131072 * D47 ^ 10)
         ' V1357 is metres of meridian arc per degree of latitude. PI is assigned only in
         ' CALCULA_FATOR_ESCALAX, so that method must run first; until it does, PI is 0, V1357 is 0
         ' and every later division by it fails.
@@ -111,7 +111,7 @@ Partial Public Class FormMEMORIAL
         V4100x = V4101x * V0909
         V4104x = (Tan(V1837) / (3 * V1844 ^ 3 * V1909)) * (1 + (Tan(V1837) ^ 2) - (V1116 ^ 2 * Cos(V1837) ^ 2) - (2 * V1116 ^ 4 * Cos(V1837) ^ 4)) * 1.0E+18 / 0.9988004799360002
         V4103x = V4104x * V0909 ^ 3
-        V4201x = Tan(V1837) / 15 / V1844 ^ 5 / V1909 * (2 + (5 * Tan(V1837) ^ 5) + (3 * Tan(V1837) ^ 4)) * 1.0E+30 / 0.9980015993601282
+        V4201x = Tan(V1837) / 15 / V1844 ^ 5 / V1909 * (2 + (5 * Tan(V1837) ^ 2) + (3 * Tan(V1837) ^ 4)) * 1.0E+30 / 0.9980015993601282
         V4200x = V4201x * (V0909 ^ 5)
         If VLESTE > 500000 Then
             V1357 = ((V4100x - V4103x + V4200x) / 3600) * (-1)
@@ -159,23 +159,27 @@ Partial Public Class FormMEMORIAL
         Dim VET3 As Double, VETR3 As Double, VETS3 As Double, VETCLA As Double
         Dim VETL1 As Double, VETL2 As Double, VETL5 As Double, VETR As Double, VRMC4 As Double
         '*******************************************************
+        ' Each ellipsoid takes its own flattening, as in CONVERTE_UTMGEOX.
         If IDATUM = 0 Then
             IA = 6378160
+            DaTEMP = 0.003352891869237217
         End If
         '*******************************************************
         If IDATUM = 1 Then
             IA = 6378388
+            DaTEMP = 1 / 297.00074502
         End If
         '*******************************************************
         If IDATUM = 2 Then
             IA = 6378137
+            DaTEMP = 1 / 298.257223563
         End If
         '*******************************************************
         If IDATUM = 3 Then
             IA = 6378137
+            DaTEMP = 1 / 298.257222101
         End If
         '***********************************************
-        DaTEMP = 0.003352891869237217
         '*******************************
         Dim VLESTE As Double
         Dim VNORT As Double
@@ -289,9 +293,10 @@ Partial Public Class FormMEMORIAL
         VSINAL_SEGA = Sign(VLATITUDESEGUNDOS)
         VSEGSEG = VLATITUDESEGUNDOS * VSINAL_SEGA
         ' Int is applied to the absolute value, so it truncates. The sign is restored from
-        ' VSINAL_SEGA.
+        ' VSINAL_SEGA. The packed MM.SSsssss is rounded to its seven decimals, so a whole minute
+        ' that the binary fraction leaves just below (29 as 28.9999999) is not cut one low.
         VSEGMIN = Int(VSEGSEG)
-        VSEGGRAUS = (VSEGSEG - VSEGMIN) * 100
+        VSEGGRAUS = Round((VSEGSEG - VSEGMIN) * 100, 7)
         VSEGMINUTO = Int(VSEGGRAUS)
         VSEGSEGUNDO = (VSEGGRAUS - VSEGMINUTO) * 100
         '*
@@ -299,7 +304,7 @@ Partial Public Class FormMEMORIAL
         VSINAL_SEGO = Sign(VLONGITUDESEGUNDOS)
         VSEGSEG0 = VLONGITUDESEGUNDOS * VSINAL_SEGO
         VSEGMIN0 = Int(VSEGSEG0)
-        VSEGGRAUS0 = (VSEGSEG0 - VSEGMIN0) * 100
+        VSEGGRAUS0 = Round((VSEGSEG0 - VSEGMIN0) * 100, 7)
         VSEGMINUTO0 = Int(VSEGGRAUS0)
         VSEGSEGUNDO0 = (VSEGGRAUS0 - VSEGMINUTO0) * 100
         '

@@ -87,13 +87,13 @@ Partial Public Class FormMEMORIAL
             CLON3 = LO + CLON2 + (CLON - (1 + Int(CLON))) * 100 / 3600
         Else
             CLON2 = Int(CLON) / 60
-            CLON3 = LO + CLON2 + (Int(CLON) - CLON) * 100 / 3600
+            CLON3 = LO + CLON2 + (CLON - Int(CLON)) * 100 / 3600
         End If
 
         FKD6 = 0.234375 * FKL4 + 0.41015625 * FKL6 + 0.538330078125 * FKL8 + 0.63446044921875 * B9
         B46 = 0.068359375 * FKL6 + 0.15380859375 * FKL8 + 0.23792266845703125 * B9
         B47 = 0.01922607421875 * FKL8 + 0.0528717041015625 * B9
-        B48 = 0.00487518310546875 * B9
+        B48 = 0.00528717041015625 * B9
 
         'CONTINUAÇÃO DO PROCESSO DE DIVISÃO
         If VLAT < 0 Then
@@ -109,7 +109,7 @@ Partial Public Class FormMEMORIAL
             CLAT3 = LA + CLAT2 + (CLAT - (1 + Int(CLAT))) * 100 / 3600
         Else
             CLAT2 = Int(CLAT) / 60
-            CLAT3 = LA + CLAT2 + (Int(CLAT) - CLAT) * 100 / 3600
+            CLAT3 = LA + CLAT2 + (CLAT - Int(CLAT)) * 100 / 3600
         End If
 
         ' Same unpacking as above: the easting terms use CLONB3 and CLATB3, the northing terms use
@@ -125,7 +125,7 @@ Partial Public Class FormMEMORIAL
             CLONB3 = LOB + CLONB2 + (CLONB - (1 + Int(CLONB))) * 100 / 3600
         Else
             CLONB2 = Int(CLONB) / 60
-            CLONB3 = LOB + CLONB2 + (Int(CLONB) - CLONB) * 100 / 3600
+            CLONB3 = LOB + CLONB2 + (CLONB - Int(CLONB)) * 100 / 3600
         End If
 
         RN = GRA / Math.Sqrt(1 - FKL * Math.Sin(CLAT3 * PI / 180) ^ 2)
@@ -158,7 +158,7 @@ Partial Public Class FormMEMORIAL
             CLATB3 = LAB + CLATB2 + (CLATB - (1 + Int(CLATB))) * 100 / 3600
         Else
             CLATB2 = Int(CLATB) / 60
-            CLATB3 = LAB + CLATB2 + (Int(CLATB) - CLATB) * 100 / 3600
+            CLATB3 = LAB + CLATB2 + (CLATB - Int(CLATB)) * 100 / 3600
         End If
 
         MSS4 = 5.5245825495862E-22 * RN * Math.Sin(RADIANOS(CLAT3 * Math.Sign(CLAT3))) *
@@ -172,8 +172,8 @@ Partial Public Class FormMEMORIAL
                (Math.Sin(RADIANOS(CLATB3 * Math.Sign(CLATB3))) * (Math.Cos(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 5 / 720) *
                 (61 - 58 * Math.Tan(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2 +
                  Math.Tan(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 4 +
-                 270 * FKEL2 * Math.Cos(CLATB3 * Math.Sign(CLATB3)) ^ 2 -
-                 330 * FKEL2 * Math.Sin(CLATB3 * Math.Sign(CLATB3)) ^ 2) * 0.9996 * 1.0E+24) *
+                 270 * FKEL2 * Math.Cos(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2 -
+                 330 * FKEL2 * Math.Sin(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2) * 0.9996 * 1.0E+24) *
                (0.0001 * (VLOGRAU * Math.Sign(VLOGRAU) - CLONB3 * Math.Sign(CLONB3)) * 3600 *
                 Math.Sign(0.0001 * (CLONB3 * Math.Sign(VLOGRAU) - VLOGRAU * Math.Sign(CLONB3)) * 3600)) ^ 6
 
@@ -254,14 +254,16 @@ Partial Public Class FormMEMORIAL
         M13 = (Math.Abs(Int(M11) - M11) * 60)
         'calculo para temos o padrão formato GGG° MM’ SS.ss"(página 41 pg.19) 
         M14 = M13 / 10000
-        M15 = -(M12 / 100 + M10 + M14)
+        ' M9 is the size only. The sign follows the side of the meridian and the hemisphere: east
+        ' of it in the south, or west of it in the north, is negative.
+        M15 = (M12 / 100 + M10 + M14) * Math.Sign(CLONB3 - VLOGRAU) * Math.Sign(CLAT3)
         M18 = M15
 
         'FORMATA RESULTADOS
-        VCM = Format(M18, "#00.000000")
-        ' M9 = 0.5125 gives M12 = 30, M13 = 45, M15 = -0.3045, formatted "-00.304500", so VCM is
-        ' -00°30'45.00". The Mid positions rely on that leading minus, which M15 carries because
-        ' M9 is an absolute value.
+        VCM = Format(M18, "+#00.000000;-#00.000000")
+        ' M9 = 0.5125 east of the meridian in the south gives M12 = 30, M13 = 45, M15 = -0.3045,
+        ' formatted "-00.304500", so VCM is -00°30'45.00". The Mid positions rely on that leading
+        ' sign, which the format gives to every value.
         VCM = Mid(VCM, 1, 3) + "°" + Mid(VCM, 5, 2) + "'" + Format(M14 * 10000, "00.00") + Chr(34) + " "
 
     End Sub

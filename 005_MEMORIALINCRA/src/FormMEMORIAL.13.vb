@@ -45,7 +45,7 @@ Partial Public Class FormMEMORIAL
             PCDB5 = (15 / 64) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 4 + (105 / 256) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 6 + (2205 / 4096) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 8 + (10395 / 16384) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 10
             PCE4 = (35 / 512) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 6 + (315 / 2048) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 8 + (31185 / 131072) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 10
             PCF5 = (315 / 16384) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 8 + (3465 / 65536) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 10
-            PCG5 = (639 / 131072) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 10
+            PCG5 = (693 / 131072) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 10
 
         PCDO1 = (PCDA5 * PCA5 * (1 - (((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5 ^ 2)) / 2)
         PCDO2 = (PCDB5 * PCA5 * (1 - (((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5 ^ 2)) / 4)
@@ -67,7 +67,7 @@ Partial Public Class FormMEMORIAL
         ' 1.0E+36 cancels the 1e-6 scaling of LAT6 raised to the sixth power, and
         ' 1.0024033635872278 is 1/0.9996^6. The T and R factors follow the same pattern, for
         ' example 1.000800480256128 = 1/0.9996^2 with 1.0E+12.
-        T26 = LAT_TAN / (PCDM * Math.Sin(RADIANOS(PCDN))) * (61 + 90 * ((Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2)) + 45 * ((Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 4)) + 107 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / (PCD5 ^ 2)) ^ 2) * Math.Cos(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2 - 162 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / (PCD5 ^ 2)) ^ 2) * Math.Sin(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2 - 45 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / (PCD5 ^ 2)) ^ 2) * (Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2) * (Math.Sin(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2)) * 1.0024033635872278 * 1.0E+36
+        T26 = LAT_TAN / (PCDM * Math.Sin(RADIANOS(PCDN))) * (61 + 90 * ((Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2)) + 45 * ((Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 4)) + 107 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / PCD5) ^ 2) * Math.Cos(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2 - 162 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / PCD5) ^ 2) * Math.Sin(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2 - 45 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / PCD5) ^ 2) * (Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2) * (Math.Sin(RADIANOS(LAT5) * Math.Sign(LAT5)) ^ 2)) * 1.0024033635872278 * 1.0E+36
         LAT_TAN = Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5))
         PCDM = 2 * (PCA5 / Math.Sqrt(1 - (((PCA5 ^ 2 - PCD5 ^ 2) / PCA5 ^ 2)) * ((Math.Sin(RADIANOS(LAT5)))) ^ 2)) ^ 2
         PCDN = 0.000277777777777777
@@ -75,7 +75,7 @@ Partial Public Class FormMEMORIAL
         LAT_TAN = Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5))
         PCDM = 24 * (PCA5 / Math.Sqrt(1 - (((PCA5 ^ 2 - PCD5 ^ 2) / PCA5 ^ 2)) * ((Math.Sin(RADIANOS(LAT5)))) ^ 2)) ^ 4
         PCDN = 0.000277777777777777
-        T24 = LAT_TAN / (PCDM * Math.Sin(RADIANOS(PCDN))) * (5 + (3 * ((Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 2)) + 6 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / (PCD5 ^ 2)) ^ 2) * (Math.Cos(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 2 - (6 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / (PCD5 ^ 2)) ^ 2) * (Math.Sin(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 2) - (3 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / (PCD5 ^ 2)) ^ 4) * (Math.Cos(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 4) - (9 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / (PCD5 ^ 2)) ^ 4) * (Math.Cos(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 4) * ((Math.Sin(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 2)) * 1.0016016012808964 * 1.0E+24
+        T24 = LAT_TAN / (PCDM * Math.Sin(RADIANOS(PCDN))) * (5 + (3 * ((Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 2)) + 6 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / PCD5) ^ 2) * (Math.Cos(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 2 - (6 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / PCD5) ^ 2) * (Math.Sin(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 2) - (3 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / PCD5) ^ 4) * (Math.Cos(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 4) - (9 * ((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2) / PCD5) ^ 4) * (Math.Cos(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 4) * ((Math.Sin(RADIANOS(LAT5) * Math.Sign(LAT5))) ^ 2)) * 1.0016016012808964 * 1.0E+24
         ' Scaled down so that the high powers in F27 and F28 stay in a moderate range.
         LAT6 = 0.000001 * PT_X
 

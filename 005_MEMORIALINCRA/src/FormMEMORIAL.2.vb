@@ -195,10 +195,10 @@ Partial Public Class FormMEMORIAL
             FLAGOK = True
         Catch
             ' Any failure while reading the saved state deletes the whole MEMORIALINCRA subtree,
-            ' so the next run starts from defaults.
+            ' so the next run starts from defaults; a key already missing is no second failure.
             Dim regKey As RegistryKey
-            regKey = Registry.CurrentUser.OpenSubKey("Software\Valnero", True)
-            regKey.DeleteSubKeyTree("MEMORIALINCRA")
+            regKey = Registry.CurrentUser.CreateSubKey("Software\Valnero")
+            regKey.DeleteSubKeyTree("MEMORIALINCRA", False)
             regKey.Close()
             FLAGOK = False
             MsgBox("*** ERRO NA LEITURA/GRAVAÇÃO DE DADOS DO REGISTRO! *** CLIQUE EM SAIR E EXECUTE O MEMORIAL NOVAMENTE.", MsgBoxStyle.Exclamation)
@@ -207,7 +207,6 @@ Partial Public Class FormMEMORIAL
         ' Close runs before RESIZEFORM, so this conversion mode never builds the resize table.
         If XTIPO = 101 Then 'CRIAR ARQUIVO TXT NA TEXTBOX FAZ A LEITURA DO ARQUIVO RTF
             Call CRTFTXT2()
-            XTIPO = 102
             Call GR_VAR_REGX()
             Me.Close()
         End If
@@ -268,7 +267,8 @@ Partial Public Class FormMEMORIAL
     End Sub
 
     ''' <summary>
-    ''' Reads the RTF file named by XARQRTF and writes its plain text to XARQTXT.
+    ''' Reads the RTF file named by XARQRTF and writes its plain text to XARQTXT. Only a written
+    ''' file sets XTIPO to 102; after a failure, told in its message, the request 101 stays.
     ''' </summary>
     Private Sub CRTFTXT2()
 
@@ -292,6 +292,7 @@ Partial Public Class FormMEMORIAL
             objWriter.Write(sBuild.ToString())
             objWriter.Close()
             sBuild = Nothing
+            XTIPO = 102
         Catch Exp As System.Exception
             MessageBox.Show(Exp.Message)
         End Try
@@ -299,10 +300,21 @@ Partial Public Class FormMEMORIAL
     End Sub
 
     ''' <summary>
-    ''' XTIPO and the registry state are saved before the YHH values are cleared. LER_DADOSX then
-    ''' reads the chosen file into a key that has no YHH values.
+    ''' Once a file is chosen, XTIPO and the registry state are saved before the YHH values are
+    ''' cleared. LER_DADOSX then reads the chosen file into a key that has no YHH values. A cancelled
+    ''' choice changes nothing.
     ''' </summary>
     Private Sub CMDABRIRDADOS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMDABRIRDADOS.Click
+        With OpenFileDialog1
+            .CheckFileExists = True
+            .ReadOnlyChecked = True
+            .Title = "Selecione Arquivo de Memorial INCRA.."
+            .FileName = XARQM
+            .DefaultExt = "MEM"
+            .Filter = "Arquivo de Memorial INCRA (*.MEM) |*.MEM"
+            If .ShowDialog() <> DialogResult.OK Then Exit Sub
+        End With
+
         XTIPO = 1
         Call GR_VAR_REGX()
         K_MEMREG = Registry.CurrentUser.OpenSubKey(MEMREG, RegistryKeyPermissionCheck.ReadWriteSubTree)
@@ -318,16 +330,6 @@ Partial Public Class FormMEMORIAL
         Next
 
         K_MEMREG.Close()
-
-        With OpenFileDialog1
-            .CheckFileExists = True
-            .ReadOnlyChecked = True
-            .Title = "Selecione Arquivo de Memorial INCRA.."
-            .FileName = XARQM
-            .DefaultExt = "MEM"
-            .Filter = "Arquivo de Memorial INCRA (*.MEM) |*.MEM"
-            .ShowDialog()
-        End With
 
         XARQM = OpenFileDialog1.FileName
         Me.Text = "MEMORIAL INCRA * " & XARQM
@@ -383,7 +385,8 @@ Partial Public Class FormMEMORIAL
             .Title = "Selecione Arquivo de Memorial..."
             .Filter = "Arquivo de Memorial (*.MEM) |*.MEM"
             .FileName = XARQM
-            .ShowDialog()
+            ' A cancelled choice writes nothing.
+            If .ShowDialog() <> DialogResult.OK Then Exit Sub
         End With
 
         XARQM = SaveFileDialog1.FileName
@@ -541,6 +544,8 @@ Partial Public Class FormMEMORIAL
         ComboBox1.Items.Clear()
         ComboBox1.Items.AddRange(XLPONTO)
 
+        ' A list left with no selection keeps the last row.
+        If LBPONTOS.SelectedIndex < 0 Then Exit Sub
         ILBP = LBPONTOS.SelectedIndex
 
         TXTPONTO.Text = XPONTO(ILBP)

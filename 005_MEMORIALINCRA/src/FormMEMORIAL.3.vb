@@ -48,156 +48,159 @@ Partial Public Class FormMEMORIAL
         XARQDOC = _
         Mid(XARQM, 1, Len(XARQM) - 4) & "-MEMORIAL.TXT"
         ' Output mode replaces any existing file of that name. File number 3 stays open until
-        ' FileClose(3) below.
+        ' FileClose(3) below, which also runs when writing fails.
         FileOpen(3, XARQDOC, OpenMode.Output)
+        Try
 
-        'PARA PREENCHER O MEMORIAL POR UMA SÉRIE DE VARIÁVEIS STRINGS
-        Dim IC As Integer
-        Dim SLINHA As String
-        Dim TEXTO1 As String
-        Dim TEXTO2 As String
-        Dim TEXTO3 As String
-        Dim TEXTO4 As String
-        Dim TEXTO5 As String
-        Dim TEXTO6 As String
-        Dim TEXTO7 As String
-        Dim XDIST As String
-        Dim SRAIO As String
-        Dim XCY As String
-        Dim XCX As String
+            'PARA PREENCHER O MEMORIAL POR UMA SÉRIE DE VARIÁVEIS STRINGS
+            Dim IC As Integer
+            Dim SLINHA As String
+            Dim TEXTO1 As String
+            Dim TEXTO2 As String
+            Dim TEXTO3 As String
+            Dim TEXTO4 As String
+            Dim TEXTO5 As String
+            Dim TEXTO6 As String
+            Dim TEXTO7 As String
+            Dim XDIST As String
+            Dim SRAIO As String
+            Dim XCY As String
+            Dim XCX As String
 
-        'CABEÇALHO DO MEMORIAL
-        SLINHA = "                                              MEMORIAL DESCRITIVO"
+            'CABEÇALHO DO MEMORIAL
+            SLINHA = "                                              MEMORIAL DESCRITIVO"
 
-        PrintLine(3, SLINHA)
-        PrintLine(3, " ")
-        PrintLine(3, " ")
-        SLINHA = "Imóvel       : " & TXTIMOVEL.Text
-        PrintLine(3, SLINHA)
-        SLINHA = "Gleba        : " & TXTCOMARCA.Text
-        PrintLine(3, SLINHA)
-        SLINHA = "Proprietário : " & TXTPROPRIETARIO.Text
-        PrintLine(3, SLINHA)
-        SLINHA = "Município    : " & TXTMUNICIPIO.Text & " U.F: " & TXTESTADO.Text & " - BR"
-        PrintLine(3, SLINHA)
-        SLINHA = "Matrícula    : " & TXTMATRICULA.Text
-        PrintLine(3, SLINHA)
-        SLINHA = "Código Imovel: " & TXTCODIGO.Text
-        PrintLine(3, SLINHA)
-        SLINHA = "Área (ha)    : " & XAREAHA
-        PrintLine(3, SLINHA)
-        SLINHA = "Perímetro (m): " & XPERIMETRO
+            PrintLine(3, SLINHA)
+            PrintLine(3, " ")
+            PrintLine(3, " ")
+            SLINHA = "Imóvel       : " & TXTIMOVEL.Text
+            PrintLine(3, SLINHA)
+            SLINHA = "Gleba        : " & TXTCOMARCA.Text
+            PrintLine(3, SLINHA)
+            SLINHA = "Proprietário : " & TXTPROPRIETARIO.Text
+            PrintLine(3, SLINHA)
+            SLINHA = "Município    : " & TXTMUNICIPIO.Text & " U.F: " & TXTESTADO.Text & " - BR"
+            PrintLine(3, SLINHA)
+            SLINHA = "Matrícula    : " & TXTMATRICULA.Text
+            PrintLine(3, SLINHA)
+            SLINHA = "Código Imovel: " & TXTCODIGO.Text
+            PrintLine(3, SLINHA)
+            SLINHA = "Área (ha)    : " & XAREAHA
+            PrintLine(3, SLINHA)
+            SLINHA = "Perímetro (m): " & XPERIMETRO
 
-        PrintLine(3, SLINHA)
+            PrintLine(3, SLINHA)
 
-        'IMPRIME LINHA DE SEPARAÇÃO NO ARQUIVO (TXT) MEMORIAL
-        PrintLine(3, " ")
-        SLINHA = " "
+            'IMPRIME LINHA DE SEPARAÇÃO NO ARQUIVO (TXT) MEMORIAL
+            PrintLine(3, " ")
+            SLINHA = " "
 
-        ' Vertex arrays are indexed 0 to XNPT - 1, one entry per boundary point.
-        For IC = 0 To XNPT - 1
+            ' Vertex arrays are indexed 0 to XNPT - 1, one entry per boundary point.
+            For IC = 0 To XNPT - 1
 
-            PrintLine(3, "")
-            'ORGANIZAÇÃO DAS STRINGS
-            If IC = 0 Then
-                ' Only the first vertex opens with its own coordinates and situation. Later
-                ' vertices reach them through the side that leads to them.
-                TEXTO1 = "            Inicia-se a descrição deste perímetro no vértice " & XPONTO(IC) & ", "
-                PrintLine(3, TEXTO1)
+                PrintLine(3, "")
+                'ORGANIZAÇÃO DAS STRINGS
+                If IC = 0 Then
+                    ' Only the first vertex opens with its own coordinates and situation. Later
+                    ' vertices reach them through the side that leads to them.
+                    TEXTO1 = "            Inicia-se a descrição deste perímetro no vértice " & XPONTO(IC) & ", "
+                    PrintLine(3, TEXTO1)
 
-                ' FormatNumber groups digits by the current culture. The three Replace calls swap
-                ' "." and ",", using ":" as a temporary mark, so "7,456,123.456" becomes
-                ' "7.456.123,456".
-                XCY = Replace(Replace(Replace(FormatNumber(XCOORDY(IC), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
-                XCX = Replace(Replace(Replace(FormatNumber(XCOORDX(IC), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
-                TEXTO2 = "de coordenadas N " & XCY & "m e E " & XCX & "m, "
-                PrintLine(3, TEXTO2)
-                TEXTO3 = "situado " & XSITUACAO(IC) & "; "
-                PrintLine(3, TEXTO3)
-            End If
-            ' Val gives 0 for empty or non-numeric text, so such a radius is written as a straight
-            ' side with no curve phrase.
-            If Val(XRAIO(IC)) <> 0 Then 'se raio <> 0 (curva circular)
-                ' The radius is written with the distance decimals (NCDD), not the coordinate
-                ' decimals (NCDC).
-                SRAIO = Replace(Replace(Replace(FormatNumber(XRAIO(IC), NCDD, , , True), ".", ":"), ",", "."), ":", ",")
-                TEXTO7 = "em curva com raio de " + SRAIO + "m"
-            Else
-                TEXTO7 = ""
-            End If 'raio
+                    ' FormatNumber groups digits by the current culture. The three Replace calls swap
+                    ' "." and ",", using ":" as a temporary mark, so "7,456,123.456" becomes
+                    ' "7.456.123,456".
+                    XCY = Replace(Replace(Replace(FormatNumber(XCOORDY(IC), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
+                    XCX = Replace(Replace(Replace(FormatNumber(XCOORDX(IC), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
+                    TEXTO2 = "de coordenadas N " & XCY & "m e E " & XCX & "m, "
+                    PrintLine(3, TEXTO2)
+                    TEXTO3 = "situado " & XSITUACAO(IC) & "; "
+                    PrintLine(3, TEXTO3)
+                End If
+                ' Val gives 0 for empty or non-numeric text, so such a radius is written as a straight
+                ' side with no curve phrase.
+                If Val(XRAIO(IC)) <> 0 Then 'se raio <> 0 (curva circular)
+                    ' The radius is written with the distance decimals (NCDD), not the coordinate
+                    ' decimals (NCDC).
+                    SRAIO = Replace(Replace(Replace(FormatNumber(XRAIO(IC), NCDD, , , True), ".", ":"), ",", "."), ":", ",")
+                    TEXTO7 = "em curva com raio de " + SRAIO + "m"
+                Else
+                    TEXTO7 = ""
+                End If 'raio
 
-            ' The data for vertex IC (azimuth, distance, radius) describes the side that ends at
-            ' IC. Its neighbouring owner is stored on the previous vertex, hence XCONFRONTA(IC -
-            ' 1).
-            If IC > 0 And IC < XNPT - 1 Then
-                TEXTO1 = "deste segue " & XCONFRONTA(IC - 1) & ", "
-                PrintLine(3, TEXTO1)
+                ' The data for vertex IC (azimuth, distance, radius) describes the side that ends at
+                ' IC. Its neighbouring owner is stored on the previous vertex, hence XCONFRONTA(IC -
+                ' 1).
+                If IC > 0 And IC < XNPT - 1 Then
+                    TEXTO1 = "deste segue " & XCONFRONTA(IC - 1) & ", "
+                    PrintLine(3, TEXTO1)
 
-                XDIST = Replace(Replace(Replace(FormatNumber(XDISTANCIA(IC), NCDD, , , True), ".", ":"), ",", "."), ":", ",")
-                TEXTO2 = "com azimute " & XAZIMUTE(IC) & " e distância de " & XDIST & "m " + TEXTO7 + " até o vértice " & XPONTO(IC) & ", "
-                PrintLine(3, TEXTO2)
+                    XDIST = Replace(Replace(Replace(FormatNumber(XDISTANCIA(IC), NCDD, , , True), ".", ":"), ",", "."), ":", ",")
+                    TEXTO2 = "com azimute " & XAZIMUTE(IC) & " e distância de " & XDIST & "m " + TEXTO7 + " até o vértice " & XPONTO(IC) & ", "
+                    PrintLine(3, TEXTO2)
 
-                XCY = Replace(Replace(Replace(FormatNumber(XCOORDY(IC), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
-                XCX = Replace(Replace(Replace(FormatNumber(XCOORDX(IC), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
-                TEXTO3 = "de coordenadas N " & XCY & "m e E " & XCX & "m, "
-                TEXTO4 = "situado " & XSITUACAO(IC) & "; "
-                PrintLine(3, TEXTO3)
-                PrintLine(3, TEXTO4)
-            End If
+                    XCY = Replace(Replace(Replace(FormatNumber(XCOORDY(IC), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
+                    XCX = Replace(Replace(Replace(FormatNumber(XCOORDX(IC), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
+                    TEXTO3 = "de coordenadas N " & XCY & "m e E " & XCX & "m, "
+                    TEXTO4 = "situado " & XSITUACAO(IC) & "; "
+                    PrintLine(3, TEXTO3)
+                    PrintLine(3, TEXTO4)
+                End If
 
-            ' The last vertex gets no coordinates or situation. The text after the loop calls it
-            ' the starting point, so the list is expected to close back on vertex 0. This branch
-            ' reads IC - 1, so at least two points are needed.
-            If IC = XNPT - 1 Then
-                TEXTO1 = "deste segue " & XCONFRONTA(IC - 1) & ", "
-                PrintLine(3, TEXTO1)
+                ' The last vertex gets no coordinates or situation. The text after the loop calls it
+                ' the starting point, so the list is expected to close back on vertex 0. This branch
+                ' reads IC - 1, so at least two points are needed.
+                If IC = XNPT - 1 Then
+                    TEXTO1 = "deste segue " & XCONFRONTA(IC - 1) & ", "
+                    PrintLine(3, TEXTO1)
 
-                XDIST = Replace(Replace(Replace(FormatNumber(XDISTANCIA(IC), NCDD, , , True), ".", ":"), ",", "."), ":", ",")
-                TEXTO2 = "com azimute " & XAZIMUTE(IC) & " e distância de " & XDIST & "m " + TEXTO7 + " até o vértice " & XPONTO(IC) & ", "
-                PrintLine(3, TEXTO2)
-            End If
+                    XDIST = Replace(Replace(Replace(FormatNumber(XDISTANCIA(IC), NCDD, , , True), ".", ":"), ",", "."), ":", ",")
+                    TEXTO2 = "com azimute " & XAZIMUTE(IC) & " e distância de " & XDIST & "m " + TEXTO7 + " até o vértice " & XPONTO(IC) & ", "
+                    PrintLine(3, TEXTO2)
+                End If
 
-        Next IC
+            Next IC
 
-        TEXTO1 = "ponto inicial da descrição deste perímetro."
-        PrintLine(3, TEXTO1)
-        TEXTO1 = " "
-        PrintLine(3, TEXTO1)
-        TEXTO1 = "Todas as coordenadas aqui descritas estão georreferenciadas ao Sistema "
-        TEXTO2 = "Geodésico Brasileiro,a partir da estação ativa da RBMC de Brasília, de "
-        TEXTO3 = "coordenadas E.................... e N..................., e encontram-se "
-        ' The central meridian is taken from the combo box text as it stands.
-        TEXTO4 = "representadas no Sistema UTM, referenciadas ao Meridiano Central nº " & ComboBox4.Text & " WGr, "
-        TEXTO5 = "tendo como Datum o " & XDATUM & ". Todos os azimutes e distâncias, área e perímetro "
-        TEXTO6 = "foram calculados no plano de projeção UTM."
-        PrintLine(3, TEXTO1)
-        PrintLine(3, TEXTO2)
-        PrintLine(3, TEXTO3)
-        PrintLine(3, TEXTO4)
-        PrintLine(3, TEXTO5)
-        PrintLine(3, TEXTO6)
+            TEXTO1 = "ponto inicial da descrição deste perímetro."
+            PrintLine(3, TEXTO1)
+            TEXTO1 = " "
+            PrintLine(3, TEXTO1)
+            TEXTO1 = "Todas as coordenadas aqui descritas estão georreferenciadas ao Sistema "
+            TEXTO2 = "Geodésico Brasileiro,a partir da estação ativa da RBMC de Brasília, de "
+            TEXTO3 = "coordenadas E.................... e N..................., e encontram-se "
+            ' The central meridian is taken from the combo box text as it stands.
+            TEXTO4 = "representadas no Sistema UTM, referenciadas ao Meridiano Central nº " & ComboBox4.Text & " WGr, "
+            TEXTO5 = "tendo como Datum o " & XDATUM & ". Todos os azimutes e distâncias, área e perímetro "
+            TEXTO6 = "foram calculados no plano de projeção UTM."
+            PrintLine(3, TEXTO1)
+            PrintLine(3, TEXTO2)
+            PrintLine(3, TEXTO3)
+            PrintLine(3, TEXTO4)
+            PrintLine(3, TEXTO5)
+            PrintLine(3, TEXTO6)
 
-        'PARA FINALIZAR SEGUNDO TEXTO
-        PrintLine(3, " ")
-        PrintLine(3, " ")
-        TEXTO1 = "                                " & TXTMUNICIPIO.Text & " , " & XDATA
-        PrintLine(3, TEXTO1)
+            'PARA FINALIZAR SEGUNDO TEXTO
+            PrintLine(3, " ")
+            PrintLine(3, " ")
+            TEXTO1 = "                                " & TXTMUNICIPIO.Text & " , " & XDATA
+            PrintLine(3, TEXTO1)
 
-        'PARA FINALIZAR TERCEIRO TEXTO
-        PrintLine(3, " ")
-        PrintLine(3, " ")
-        PrintLine(3, " ")
-        TEXTO1 = "                              -------------------------------"
-        PrintLine(3, TEXTO1)
-        TEXTO1 = "                             RT - Nome do responsável técnico"
-        PrintLine(3, TEXTO1)
-        TEXTO1 = "                            Eng. Agrimensor CREA XX.XXX/X - .."
-        PrintLine(3, TEXTO1)
-        TEXTO1 = "                           Código Credenciamento ASR - " & TXTCODIGO.Text & "......"
-        PrintLine(3, TEXTO1)
+            'PARA FINALIZAR TERCEIRO TEXTO
+            PrintLine(3, " ")
+            PrintLine(3, " ")
+            PrintLine(3, " ")
+            TEXTO1 = "                              -------------------------------"
+            PrintLine(3, TEXTO1)
+            TEXTO1 = "                             RT - Nome do responsável técnico"
+            PrintLine(3, TEXTO1)
+            TEXTO1 = "                            Eng. Agrimensor CREA XX.XXX/X - .."
+            PrintLine(3, TEXTO1)
+            TEXTO1 = "                           Código Credenciamento ASR - " & TXTCODIGO.Text & "......"
+            PrintLine(3, TEXTO1)
 
-        'FECHA ARQUIVO DE MEMORIAL GRAVANDO OS DADOS NO MESMO.
-        FileClose(3)
+        Finally
+            'FECHA ARQUIVO DE MEMORIAL GRAVANDO OS DADOS NO MESMO.
+            FileClose(3)
+        End Try
 
         'EMITE MENSAGEM AO USUÁRIO
         MsgBox("*** Memorial gravado em ==> " & XARQDOC & "<==")

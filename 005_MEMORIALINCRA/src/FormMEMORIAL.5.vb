@@ -40,14 +40,15 @@ Partial Public Class FormMEMORIAL
         K_MEMREG.SetValue("X18", TXTCINCRA.Text, Microsoft.Win32.RegistryValueKind.String)
 
         ' The local coordinates are computed here, before X19 is written, so XSGL reflects this
-        ' vertex set. Any exception from either computation is discarded, and X19 then gets
-        ' whatever XSGL already held.
+        ' vertex set. A failure of either computation is told, and the local values then keep
+        ' what they held before.
         If XTIPO = 4 Or XTIPO = 5 Or XTIPO = 6 Or XTIPO = 9 Or XTIPO = 91 Or XTIPO = 92 Then
             If XNPT > 0 Then
                 Try
                     CALCULA_LOCAL()
                     CALCULA_LOCAL_SGL()
-                Catch
+                Catch Exp As System.Exception
+                    MsgBox("*** ERRO NO CÁLCULO DAS COORDENADAS LOCAIS! *** " & Exp.Message, MsgBoxStyle.Exclamation)
                 End Try
             End If
         End If
@@ -244,13 +245,13 @@ Partial Public Class FormMEMORIAL
         K_MEMREG.SetValue("X59", XFLAGV, Microsoft.Win32.RegistryValueKind.String)
         K_MEMREG.SetValue("X60", XFLAGIMP, Microsoft.Win32.RegistryValueKind.String)
 
-        ' CInt throws on an empty or non-numeric combo text. The remaining values are then not
-        ' written and the key is not closed.
-        K_MEMREG.SetValue("X61", CInt(ComboBox11.Text), Microsoft.Win32.RegistryValueKind.DWord)
-        K_MEMREG.SetValue("X62", CInt(ComboBox12.Text), Microsoft.Win32.RegistryValueKind.DWord)
-        K_MEMREG.SetValue("X63", CInt(ComboBox13.Text), Microsoft.Win32.RegistryValueKind.DWord)
-        K_MEMREG.SetValue("X64", CInt(ComboBox14.Text), Microsoft.Win32.RegistryValueKind.DWord)
-        K_MEMREG.SetValue("X65", CInt(ComboBox15.Text), Microsoft.Win32.RegistryValueKind.DWord)
+        ' As with X57, Val gives 0 for an empty or non-numeric combo text, so the remaining
+        ' values are still written and the key closed.
+        K_MEMREG.SetValue("X61", Val(ComboBox11.Text), Microsoft.Win32.RegistryValueKind.DWord)
+        K_MEMREG.SetValue("X62", Val(ComboBox12.Text), Microsoft.Win32.RegistryValueKind.DWord)
+        K_MEMREG.SetValue("X63", Val(ComboBox13.Text), Microsoft.Win32.RegistryValueKind.DWord)
+        K_MEMREG.SetValue("X64", Val(ComboBox14.Text), Microsoft.Win32.RegistryValueKind.DWord)
+        K_MEMREG.SetValue("X65", Val(ComboBox15.Text), Microsoft.Win32.RegistryValueKind.DWord)
 
 
         K_MEMREG.SetValue("X71", TXTRESPONSAVEL.Text, Microsoft.Win32.RegistryValueKind.String)
@@ -266,7 +267,7 @@ Partial Public Class FormMEMORIAL
         K_MEMREG.SetValue("X86", XAREALOCHA, Microsoft.Win32.RegistryValueKind.String)
         K_MEMREG.SetValue("X87", XPERILOCAL, Microsoft.Win32.RegistryValueKind.String)
 
-        ' The key is closed only when every write above has succeeded.
+        ' The key is closed once every value above is written.
         K_MEMREG.Close()
 
     End Sub

@@ -350,7 +350,7 @@ Partial Public Class FormMEMORIAL
         PrintLine(2, "58-" & XFLAGC)
         PrintLine(2, "59-" & XFLAGV)
 
-        PrintLine(2, "60-")
+        PrintLine(2, "60-" & XFLAGIMP)
         PrintLine(2, "61-" & CStr(Val(NCDA)))
         PrintLine(2, "62-" & CStr(Val(NCDD)))
         PrintLine(2, "63-" & CStr(Val(NCDC)))

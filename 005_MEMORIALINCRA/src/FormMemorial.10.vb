@@ -268,9 +268,8 @@ Partial Public Class FormMEMORIAL
         VLACM = DLA
     End Sub
     Public Function ATanH(ByVal value As Double) As Double
-        ' Equals 0.5 * ln((1 + v) / (1 - v)) for 0 < |v| < 1. At v = 0, 1 / v is Infinity and
-        ' Infinity / Infinity is NaN, so an argument of exactly zero returns NaN.
-        ATanH = Math.Log((1 / value + 1) / (1 / value - 1)) / 2
+        ' 0.5 * ln((1 + v) / (1 - v)) for |v| < 1, so an argument of exactly zero returns 0.
+        ATanH = Math.Log((1 + value) / (1 - value)) / 2
     End Function
 #End Region
 

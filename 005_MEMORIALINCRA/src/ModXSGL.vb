@@ -4,11 +4,13 @@ Imports Autodesk.AutoCAD.EditorInput
 Module ModXSGL
 
     ''' <summary>
-    ''' This is read once, when the module is first used, and all messages go to that document's
-    ''' editor.
+    ''' The editor of the drawing that is active when a message is written.
     ''' </summary>
-    Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
-    Dim ed As Autodesk.AutoCAD.EditorInput.Editor = doc.Editor
+    ReadOnly Property ed As Autodesk.AutoCAD.EditorInput.Editor
+        Get
+            Return Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
+        End Get
+    End Property
 
     Public XCells13 As Integer
     Public XCells15 As Integer
@@ -328,7 +330,7 @@ Module ModXSGL
         For iii = 1 To Len(Coo)
             If Mid(Coo, iii, 1) = "," Then Coo = Left(Coo, iii - 1) & "." & Right(Coo, Len(Coo) - iii)
         Next iii
-        Return ""
+        Return Coo
     End Function
 
     ''' <summary>
@@ -584,7 +586,9 @@ Module ModXSGL
         GGMMSS = SinalA
     End Function
     ''' <summary>
-    ''' Takes decimal degrees rather than radians and always writes three decimals of seconds.
+    ''' Takes decimal degrees rather than radians and always writes three decimals of seconds. Half
+    ''' a thousandth of a second is added and the seconds are cut, not rounded, so 59.9996" carries
+    ''' into the minutes and degrees.
     ''' </summary>
     Public Function GGMMSS2(ByVal Ang As Double) As String
         ' Retorna o Valor Angular em Decimal no Sistema Sexagesimal como String
@@ -595,12 +599,12 @@ Module ModXSGL
             Ang = -Ang
         End If
 
-        Ang = Math.Abs(Ang)
+        Ang = Math.Abs(Ang) + 0.0005 / 3600
         S = S & Int(Ang) & Chr(176)
         Ang = (Ang - Int(Ang)) * 60
         S = S & Format(Int(Ang), "00") & "'"
         Ang = (Ang - Int(Ang)) * 60
-        S = S & Format(Math.Round(Ang, 3), "00.000") & Chr(&H22)
+        S = S & Format(Math.Floor(Ang * 1000) / 1000, "00.000") & Chr(&H22)
         GGMMSS2 = S
     End Function
 
@@ -674,7 +678,7 @@ Module ModXSGL
 
     ''' <summary>
     ''' Parses text such as 51°30'36,0" into decimal degrees, here 51.51. The sign is taken only
-    ''' from the degree part.
+    ''' from the degree part, also when it has no whole degree: -0°30'00" gives -0.5.
     ''' </summary>
     Public Function FANGDEC(ByVal ANG As String) As Double
         Dim GGs, MMs, SSs As String
@@ -691,7 +695,7 @@ Module ModXSGL
         SSs = SSs.Replace(",", ".")
         Try
             FANGDEC = Math.Abs(Val(GGs)) + Val(MMs) / 60 + Val(SSs) / 3600
-            If Val(GGs) < 0 Then FANGDEC *= (-1)
+            If InStr(GGs, "-") > 0 Then FANGDEC *= (-1)
         Catch
             FANGDEC = 0
         End Try

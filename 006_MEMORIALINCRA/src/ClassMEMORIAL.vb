@@ -32,8 +32,9 @@ Public Class ClassMEMORIAL
 
         Ofrm = New FormMEMORIAL
         ' AutoCAD's own modal call parents the form to its main window and holds the command until
-        ' the dialog closes.
+        ' the dialog closes; a closed modal form still holds its window resources until disposed.
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Ofrm)
+        Ofrm.Dispose()
 
     End Sub
 

@@ -23,14 +23,19 @@ Partial Public Class FormSHPEXP
         CBOX2.Enabled = False
         CBOX3.Enabled = False
         ' CMDEXP only sets FLGSHP and closes. The shapefile is built here, when the form loads
-        ' with FLGSHP = 1.
+        ' with FLGSHP = 1, and the flag is cleared, so a later start does not build it again.
         If FLGSHP = 1 Then
             CreateShapes()
+            K_IESREG = Registry.CurrentUser.OpenSubKey(IESREG, RegistryKeyPermissionCheck.ReadWriteSubTree)
+            K_IESREG.SetValue("FLGSHP", 0)
+            K_IESREG.Close()
         End If
     End Sub
 
     Private Sub CMDIMP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMDIMP.Click
         ReadShape()
+        ' No shapefile chosen: nothing was imported, and the window stays open.
+        If OpenFileDialog1.FileName = "" Then Exit Sub
         ' ITIPO is recorded in the registry: 1 means import, 2 export and 9 exit.
         ITIPO = 1
         K_IESREG = Registry.CurrentUser.OpenSubKey(IESREG, RegistryKeyPermissionCheck.ReadWriteSubTree)
@@ -74,6 +79,10 @@ Partial Public Class FormSHPEXP
         OpenFileDialog1.Filter = "Arquivo de SHAPE (*.SHP) |*.SHP;*.shp"
         OpenFileDialog1.ShowDialog()
         LLIN = OpenFileDialog1.FileName
+        If LLIN = "" Then
+            K_IESREG.Close()
+            Exit Sub
+        End If
         K_IESREG.SetValue("ARQSHP", LLIN, RegistryValueKind.String)
         ' Drops the last four characters, the ".SHP" extension, so "C:\a\b.SHP" gives
         ' "C:\a\b.PTS".
@@ -82,67 +91,71 @@ Partial Public Class FormSHPEXP
         K_IESREG.SetValue("ARQPTS", FIN, RegistryValueKind.String)
         K_IESREG.Close()
         LLLIN = Mid(LLIN, 1, Len(LLIN) - 4) & ".TXT"
-        ' Output mode overwrites any existing .TXT and .PTS files with the same name.
+        ' Output mode overwrites any existing .TXT and .PTS files with the same name. Both are
+        ' closed again also when the shapefile cannot be read.
         FileOpen(1, LLLIN, OpenMode.Output)
         FileOpen(2, FIN, OpenMode.Output)
+        Try
 
-        Dim XNOR As String
-        Dim XLON, XLAT, XHEI, XXPART As String
-        Dim RECNO As Integer
+            Dim XNOR As String
+            Dim XLON, XLAT, XHEI, XXPART As String
+            Dim RECNO As Integer
 
-        With ShpSHein
-            ' -1 is True, so each MoveNext loads that record's fields and parts for the loop
-            ' below.
-            .ReadDataOnMove = -1
-            .OpenShape(LLIN)
-            MsgBox(.ShapeType)
-            For RECNO = 1 To .RecordCount
-                PrintLine(1, "* REGISTRO: " & RECNO.ToString)
-                PrintLine(2, "* REGISTRO: " & RECNO.ToString)
-                For Each xfield As ArcShapeFileDLL.ShapeField In .ShapeFields
-                    xNOME = xfield.FieldName
-                    ' An empty field value is written as "*" so every field still gets a line.
-                    If Not xfield.Value Is Nothing Then
-                        XFIELDVAL = xfield.Value.ToString
-                    Else
-                        XFIELDVAL = "*"
-                    End If
-                    PrintLine(1, "** " & xNOME & " " & XFIELDVAL)
-                Next
-
-                Dim ipt As Integer
-                For ipt = 1 To .Parts.Count
-                    Dim linha As Integer
-                    Dim XIF As Integer
-                    Dim qucol As Integer
-                    ' Begins and Ends are inclusive vertex indexes for this part.
-                    linha = .Parts(ipt).Begins
-                    XIF = .Parts(ipt).Ends
-                    For qucol = linha To XIF
-                        XLON = .Vertices(qucol).X_Cord.ToString
-                        XLAT = .Vertices(qucol).Y_Cord.ToString
-                        XHEI = .Vertices(qucol).Z_Cord.ToString
-                        If Not IsDBNull(.Vertices(qucol).PartNo) Then
-                            XNOR = .Vertices(qucol).PartNo.ToString("00")
+            With ShpSHein
+                ' -1 is True, so each MoveNext loads that record's fields and parts for the loop
+                ' below.
+                .ReadDataOnMove = -1
+                .OpenShape(LLIN)
+                MsgBox(.ShapeType)
+                For RECNO = 1 To .RecordCount
+                    PrintLine(1, "* REGISTRO: " & RECNO.ToString)
+                    PrintLine(2, "* REGISTRO: " & RECNO.ToString)
+                    For Each xfield As ArcShapeFileDLL.ShapeField In .ShapeFields
+                        xNOME = xfield.FieldName
+                        ' An empty field value is written as "*" so every field still gets a line.
+                        If Not xfield.Value Is Nothing Then
+                            XFIELDVAL = xfield.Value.ToString
                         Else
-                            XNOR = "00"
+                            XFIELDVAL = "*"
                         End If
-                        XXPART = XNOR
-                        PrintLine(1, "*** " & qucol.ToString("00000") & ", " & XLON & ", " & XLAT & ", " & XHEI & ", " & XXPART)
-                        ' The argument order is latitude then longitude, so Y_Cord comes first.
-                        ' The results come back through XUTMX and XUTMY, which must be used before
-                        ' the next call.
-                        CALCULA_UTM(.Vertices(qucol).Y_Cord, .Vertices(qucol).X_Cord)
-                        PrintLine(2, qucol.ToString("00000") & "....." & XUTMX & XUTMY & "   " & XXPART)
+                        PrintLine(1, "** " & xNOME & " " & XFIELDVAL)
                     Next
+
+                    Dim ipt As Integer
+                    For ipt = 1 To .Parts.Count
+                        Dim linha As Integer
+                        Dim XIF As Integer
+                        Dim qucol As Integer
+                        ' Begins and Ends are inclusive vertex indexes for this part.
+                        linha = .Parts(ipt).Begins
+                        XIF = .Parts(ipt).Ends
+                        For qucol = linha To XIF
+                            XLON = .Vertices(qucol).X_Cord.ToString
+                            XLAT = .Vertices(qucol).Y_Cord.ToString
+                            XHEI = .Vertices(qucol).Z_Cord.ToString
+                            If Not IsDBNull(.Vertices(qucol).PartNo) Then
+                                XNOR = .Vertices(qucol).PartNo.ToString("00")
+                            Else
+                                XNOR = "00"
+                            End If
+                            XXPART = XNOR
+                            PrintLine(1, "*** " & qucol.ToString("00000") & ", " & XLON & ", " & XLAT & ", " & XHEI & ", " & XXPART)
+                            ' The argument order is latitude then longitude, so Y_Cord comes first.
+                            ' The results come back through XUTMX and XUTMY, which must be used before
+                            ' the next call.
+                            CALCULA_UTM(.Vertices(qucol).Y_Cord, .Vertices(qucol).X_Cord)
+                            PrintLine(2, qucol.ToString("00000") & "....." & XUTMX & XUTMY & "   " & XXPART)
+                        Next
+                    Next
+
+                    .MoveNext()
                 Next
 
-                .MoveNext()
-            Next
-
-        End With
-        FileClose(1)
-        FileClose(2)
+            End With
+        Finally
+            FileClose(1)
+            FileClose(2)
+        End Try
         MsgBox(LLLIN & vbNewLine & "ABERTO COM => " & ShpSHein.RecordCount & " REGISTROS")
     End Sub
 
@@ -182,11 +195,14 @@ Partial Public Class FormSHPEXP
             ' Lê os dados do arquivo de texto ..
             Do While Not EOF(3)
                 Bestellung = LineInput(3)
+                ' The "* REGISTRO" lines that an import writes between records hold no point.
+                If Mid(Bestellung, 1, 1) = "*" Then Continue Do
                 '
-                ' Separação de Campos (ID_PONTO, X, Y).
+                ' Separação de Campos (ID_PONTO, X, Y). Val reads the "." decimal mark that the
+                ' points file is written with, whatever the culture.
                 XID = Mid(Bestellung, 1, 10)
-                X = Mid(Bestellung, 11, 20)
-                Y = Mid(Bestellung, 31, 20)
+                X = Val(Mid(Bestellung, 11, 20))
+                Y = Val(Mid(Bestellung, 31, 20))
                 '
                 ' Adiciona um vertice (X,Y).
                 Vertice = .Vertices.AddVertice(X, Y)
