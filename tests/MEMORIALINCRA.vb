@@ -29,10 +29,10 @@ Public Class MEMORIALINCRATests
     ''' A square of 100 m sides, listed clockwise and closed on its first point, in the packed layout (X00 "*"): one
     ''' value a vertex, its 32 fields split by ";".
     ''' </summary>
-    Private Shared Sub StoreSquare(Optional ByVal east As Integer = 500000)
+    Private Shared Sub StoreSquare(Optional ByVal east As Integer = 500000, Optional ByVal north As Integer = 8200000)
         Store("X00", "*", "X02", "Fazenda Santa Rita", "X03", "Ana Souza", "X04", "Goiania", "X05", "GO", "X06", "Gleba 1", "X07", "1234", "X11", "51")
         Dim xs = {east, east, east + 100, east + 100, east}
-        Dim ys = {8200000, 8200100, 8200100, 8200000, 8200000}
+        Dim ys = {north, north + 100, north + 100, north, north}
         Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
             k.SetValue("X20", 5, RegistryValueKind.DWord)
             For i As Integer = 0 To 4
@@ -94,6 +94,10 @@ Public Class MEMORIALINCRATests
         Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
             Assert.Equal({"VXTIPO"}, k.GetValueNames())
         End Using
+        Registry.CurrentUser.DeleteSubKeyTree(Key)
+        run = Dialog.Run(Command(), Click("CMDSAIR"))
+        Assert.Equal({"*** ERRO NA LEITURA/GRAVAÇÃO DE DADOS DO REGISTRO! *** CLIQUE EM SAIR E EXECUTE O MEMORIAL NOVAMENTE."}, run.Messages)
+        Assert.Equal(0, Stored("VXTIPO"))
     End Sub
 
     <Fact>
@@ -140,6 +144,11 @@ Public Class MEMORIALINCRATests
                                 Assert.Equal(2, form.LBPONTOS.Items.Count)
                                 Assert.Contains("Vizinho 1", form.LBPONTOS.Items(1).ToString())
                                 Assert.Contains("790,0", form.LBPONTOS.Items(1).ToString())
+                                ' A cancelled Abrir keeps the edits and the drawing's YHH values.
+                                Store("YHH0", "1A2B")
+                                form.TXTIMOVEL.Text = "Fazenda Editada"
+                                form.CMDABRIRDADOS.PerformClick()
+                                Assert.Equal({"Fazenda Editada", "1A2B"}, {form.TXTIMOVEL.Text, Stored("YHH0")})
                             End Sub)
     End Sub
 
@@ -178,8 +187,8 @@ Public Class MEMORIALINCRATests
         Dim run As New Dialog
         run.Files.Enqueue(second)
         run.Files.Enqueue(first)
-        run.Start(Command(), Click("CMDABRIRDADOS"), Click("CMDSALVARDADOS"))
-        Assert.Equal({"[file] " & second, "[file] " & first, first & " GRAVADADOS COM SUCESSO!"}, run.Messages)
+        run.Start(Command(), Click("CMDABRIRDADOS"), Click("CMDSALVARDADOS"), Click("CMDSALVARDADOS"))
+        Assert.Equal({"[file] " & second, "[file] " & first, first & " GRAVADADOS COM SUCESSO!", "[file] cancel"}, run.Messages)
         Dim saved = File.ReadAllLines(first)
         Assert.Equal(IncraLayout().Take(20), saved.Take(20))
         Dialog.Install()
@@ -207,6 +216,7 @@ Public Class MEMORIALINCRATests
                        form.LBPONTOS.SelectedIndex = 2
                    End Sub,
                    Sub(f)
+                       form.LBPONTOS.SelectedIndex = -1
                        form.ComboBox1.SelectedIndex = 3
                        form.ComboBox11.Text = "1"
                        form.ComboBox13.Text = "1"
@@ -219,6 +229,7 @@ Public Class MEMORIALINCRATests
         Assert.Contains("0°00'00,0""", form.LBPONTOS.Items(0).ToString())
         Assert.Contains("500100,0", form.LBPONTOS.Items(2).ToString().Replace(".", ""))
         Assert.Equal({1, 0, 2, 1}, {Stored("X61"), Stored("X57"), Stored("X19"), Stored("X63")})
+        Assert.Equal("11°00'00""S", form.FCDEGGMS(-10.99999, 0, "LAT"))
     End Sub
 
     <Fact>
@@ -296,6 +307,11 @@ Public Class MEMORIALINCRATests
         Assert.Equal("-0°15'44.", Left(Stored("X55"), 9))
         Assert.InRange(CDbl(Stored("X85")), 10007.8, 10008.2)
         Assert.InRange(CDbl(Stored("X87")), 400.15, 400.17)
+        ' Just south of the equator the latitudes have no whole degree (-0°27'); the local plane
+        ' keeps them south, so the clockwise square keeps a positive area.
+        StoreSquare(600000, 9950000)
+        Dialog.Run(Command(), Sub(f) CType(f.Controls.Find("RB2", True)(0), RadioButton).Checked = True, Click("CMDPLANILHAXLS"))
+        Assert.InRange(CDbl(Stored("X85")), 10000, 10020)
     End Sub
 
     <Fact>
