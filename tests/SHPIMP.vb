@@ -56,12 +56,18 @@ Public Class SHPIMPTests
         Assert.Equal(602103.74, CDbl(Mid(rows(4), 11, 20)), 1)
         Assert.Equal(7400773.31, CDbl(Mid(rows(4), 31, 20)), 1)
         Assert.EndsWith("   01", rows(4))
+        ' With no shapefile chosen nothing is imported and the window stays open.
+        Dialog.Install()
+        run = Dialog.Run(Program(), Sub(f) CType(f, FormSHPEXP).CMDIMP.PerformClick())
+        Assert.Equal({"[file] cancel"}, run.Messages)
+        Assert.False(run.ClosedItself)
+        Assert.Null(Stored("ITIPO"))
     End Sub
 
     <Fact>
     Public Sub S3_ExportStoresItsCodeAndTheNextStartBuildsThePolyline()
         Dim points As String = Dialog.Folder & "saida.PTS"
-        File.WriteAllLines(points, {"P1".PadRight(10) & "500000.000".PadLeft(20) & "7400000.000".PadLeft(20), "P2".PadRight(10) & "500100.500".PadLeft(20) & "7400000.000".PadLeft(20), "P3".PadRight(10) & "500100.500".PadLeft(20) & "7400200.250".PadLeft(20)})
+        File.WriteAllLines(points, {"* REGISTRO: 1", "P1".PadRight(10) & "500000.000".PadLeft(20) & "7400000.000".PadLeft(20), "P2".PadRight(10) & "500100.500".PadLeft(20) & "7400000.000".PadLeft(20), "P3".PadRight(10) & "500100.500".PadLeft(20) & "7400200.250".PadLeft(20)})
         Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
             k.SetValue("ARQPTS", points)
         End Using
@@ -69,10 +75,17 @@ Public Class SHPIMPTests
         Assert.True(run.ClosedItself)
         Assert.Equal({"1", "2"}, {CStr(Stored("FLGSHP")), CStr(Stored("ITIPO"))})
         Dim shape As String = Dialog.Folder & "saida.SHP"
-        run = Dialog.Run(Program())
+        ' Built under a culture whose decimal mark is the comma, as on a Brazilian Windows.
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("pt-BR")
+        Try
+            run = Dialog.Run(Program())
+        Finally
+            Globalization.CultureInfo.DefaultThreadCurrentCulture = Nothing
+        End Try
         Assert.Equal({shape & vbNewLine & " CRIADO COM SUCESSO!"}, run.Messages)
         Dim written = Shapefile.ReadAllFeatures(File.OpenRead(shape), File.OpenRead(Dialog.Folder & "saida.DBF")).Single()
         Assert.True(File.Exists(Dialog.Folder & "saida.SHX"))
+        Assert.Equal(0, Stored("FLGSHP"))
         Assert.Equal({500000.0, 7400000.0, 500100.5, 7400000.0, 500100.5, 7400200.25}, written.Geometry.Coordinates.SelectMany(Function(c) {c.X, c.Y}))
         Assert.Equal({"Texto½", 1.23, Today}, {written.Attributes("TextField"), written.Attributes("NumField"), CDate(written.Attributes("DateField")).Date})
     End Sub
