@@ -38,7 +38,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G1_OpensWithListsFilledAndTheStateReadAndWrittenBack()
+    Public Sub OpensWithListsFilledAndTheStateReadAndWrittenBack()
         StoreSquare()
         Dim form As FormMEMORIAL = Nothing
         Dim rows As New List(Of String)
@@ -73,7 +73,7 @@ Public Class MEMORIALGERALTests
     End Function
 
     <Fact>
-    Public Sub G2_AbrirReadsTheNewLayoutAndTellsIncraAndUrbanoFiles()
+    Public Sub AbrirReadsTheNewLayoutAndTellsIncraAndUrbanoFiles()
         For Each header In {"00**G", "00**", "00**I", "00**U"}
             Dim name As String = NewLayout(header)
             Dim form As FormMEMORIAL = Nothing
@@ -92,7 +92,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G2_AbrirReadsTheOldCodedLayoutAndLeavesTheFormForAMissingFile()
+    Public Sub AbrirReadsTheOldCodedLayoutAndLeavesTheFormForAMissingFile()
         Dim old As String = Dialog.Folder & "velho.MEM"
         File.WriteAllLines(old, {"01-", "02-Chacara", "03-Pedro", "11-45", "20-1", "21-1", "22-M-1", "23-12.5", "24-", "25-500000", "26-7400000", "27-", "28-Vizinho", "29-", "30-", "31-", "42-100", "43-0.01", "44-12.5", "57-2", "61-1", "62-2", "63-3", "99-"})
         Dim form As FormMEMORIAL = Nothing
@@ -113,7 +113,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G3_SalvarWritesTheChosenFileAndOpeningItGivesTheSameData()
+    Public Sub SalvarWritesTheChosenFileAndOpeningItGivesTheSameData()
         StoreSquare()
         Dim first As String = Dialog.Folder & "um.MEM", second As String = Dialog.Folder & "dois.MEM"
         Dim run As New Dialog
@@ -138,7 +138,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G4_NovosDadosSavesTheOldDataAndStartsTheNextFile()
+    Public Sub NovosDadosSavesTheOldDataAndStartsTheNextFile()
         StoreSquare()
         Dim form As FormMEMORIAL = Nothing
         Dim run = Dialog.Run(Command(), Sub(f)
@@ -155,7 +155,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G5_EditingPointsGoesBackIntoTheRowsAndKeepsTheEndsEqual()
+    Public Sub EditingPointsGoesBackIntoTheRowsAndKeepsTheEndsEqual()
         StoreSquare()
         Dim form As FormMEMORIAL = Nothing
         Dialog.Run(Command(), Sub(f)
@@ -178,7 +178,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G6_EachTemplateLaysOutItsFields()
+    Public Sub EachTemplateLaysOutItsFields()
         StoreSquare()
         Dim run = Dialog.Run(Command(), Sub(f)
                                             Dim form As FormMEMORIAL = f
@@ -209,7 +209,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G7_PrecisionsRebuildTheListAndThePerimeterAddsRoundedDistances()
+    Public Sub PrecisionsRebuildTheListAndThePerimeterAddsRoundedDistances()
         StoreSquare()
         Dim form As FormMEMORIAL = Nothing
         Dialog.Run(Command(), Sub(f)
@@ -254,7 +254,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G8_HandOffButtonsStoreTheirCodeAndClose()
+    Public Sub HandOffButtonsStoreTheirCodeAndClose()
         StoreSquare()
         Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
             k.SetValue("VSXMODMEM", "DNIT-BA     -Limites,Confrontante/Quadrante/Azimute/Distancia/Ponto/UTM:N,E")
@@ -279,7 +279,7 @@ Public Class MEMORIALGERALTests
     End Function
 
     <Fact>
-    Public Sub G8_QuadroAnaliticoComputesEachVertexAndTheFirstConvergence()
+    Public Sub QuadroAnaliticoComputesEachVertexAndTheFirstConvergence()
         Convergence("600000", "7400000")
         Assert.Equal(4, Stored("VIXTIPO"))
         Assert.Equal({"45°0'00.000"" W", "0.99960000"}, {Stored("VSXLONGITUDE3"), Stored("VSXFESCALA3")})
@@ -299,7 +299,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G9_SairSavesAndCloses()
+    Public Sub SairSavesAndCloses()
         Dim run = Dialog.Run(Command(), Sub(f)
                                             Dim form As FormMEMORIAL = f
                                             form.TXT04.Text = "Ribeirao Preto"
@@ -310,7 +310,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     <Fact>
-    Public Sub G10_ACommaInTxt06IsWarnedAbout()
+    Public Sub ACommaInTxt06IsWarnedAbout()
         Dim run = Dialog.Run(Command(), Sub(f) CType(f, FormMEMORIAL).TXT06.Text = "1,5")
         Assert.Equal({"*** Use ""."" e não "",""! ***"}, run.Messages)
     End Sub

@@ -54,7 +54,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I1_OpensWithListsFilledAndThePackedStateRead()
+    Public Sub OpensWithListsFilledAndThePackedStateRead()
         StoreSquare()
         Dim form As FormMEMORIAL = Nothing
         Dialog.Run(Command(), Sub(f) form = f)
@@ -74,7 +74,7 @@ Public Class MEMORIALINCRATests
     End Function
 
     <Fact>
-    Public Sub I1_ReadsTheOneValueAFieldLayout()
+    Public Sub ReadsTheOneValueAFieldLayout()
         Store("X02", "Sitio Alegre", "X20", 2, "X210", "1", "X220", "ABCDM-001", "X250", "500000", "X260", "8200000", "X280", "Rio Azul", "X211", "2", "X221", "ABCDM-002", "X251", "500030", "X261", "8200040", "X341", "812.5")
         Dim form As FormMEMORIAL = Nothing
         Dialog.Run(Command(), Sub(f) form = f)
@@ -86,7 +86,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I1_ABrokenStateResetsTheKeyWithItsMessage_AndSairThenStoresOnlyTheCode()
+    Public Sub ABrokenStateResetsTheKeyWithItsMessage_AndSairThenStoresOnlyTheCode()
         Store("X02", "Perdido", "X00", "*", "X20", 1, "X200", "1;ABCDM-001;*")
         Dim run = Dialog.Run(Command(), Click("CMDSAIR"))
         Assert.Equal({"*** ERRO NA LEITURA/GRAVAÇÃO DE DADOS DO REGISTRO! *** CLIQUE EM SAIR E EXECUTE O MEMORIAL NOVAMENTE."}, run.Messages)
@@ -101,7 +101,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I2_Code101ConvertsTheRtfToTextStores102AndCloses()
+    Public Sub Code101ConvertsTheRtfToTextStores102AndCloses()
         Dim rtf As String = Dialog.Folder & "memorial.rtf", txt As String = Dialog.Folder & "memorial.txt"
         File.WriteAllText(rtf, "{\rtf1\ansi{\fonttbl\f0\fswiss Helvetica;}\f0\pard MEMORIAL DESCRITIVO\par Imovel: Fazenda {\b Boa} Vista\par}")
         Store("VXTIPO", 101, "VXARQRTF", rtf, "VXARQTXT", txt)
@@ -135,7 +135,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I3_AbrirReadsThe00StarLayout()
+    Public Sub AbrirReadsThe00StarLayout()
         Open(IncraLayout(), Sub(form)
                                 Assert.Equal({"9501234", "Fazenda Rio Verde", "Gleba 7", "123.456.789-00", "CNS1", "INC1", "Carlos"}, {form.TXTCODIGO.Text, form.TXTIMOVEL.Text, form.TXTCOMARCA.Text, form.TXTCPFCNPJ.Text, form.TXTCNS.Text, form.TXTCINCRA.Text, form.TXTRESPONSAVEL.Text})
                                 Assert.Equal({"51", "5000", "A2", "V", "S", "SAD-69"}, {form.ComboBox4.Text, form.ComboBox5.Text, form.ComboBox6.Text, form.ComboBox1.Text, form.ComboBox3.Text, form.ComboBox7.Text})
@@ -153,7 +153,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I3_AbrirReadsThe00StarStarLayoutOfMemorialGeral()
+    Public Sub AbrirReadsThe00StarStarLayoutOfMemorialGeral()
         Dim lines As New List(Of String) From {"00**G", "01-", "02-Sitio Novo", "03-Maria", "04-Campinas", "05-SP", "06-", "07-", "08-", "09-", "10-", "11-45", "12-1000", "13-A3", "14-", "15-", "16-", "17-", "18-", "19-", "20-2"}
         For i As Integer = 0 To 1
             lines.AddRange({"21-" & (i + 1), "22-V-" & (i + 1), "23-" & "250.5".PadRight(17) & "3".PadRight(20) & "7", "24-", "25-" & (300000 + i * 100), "26-7000000", "27-", "28-Rio Claro " & i})
@@ -170,7 +170,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I3_AbrirReadsThe01Layout()
+    Public Sub AbrirReadsThe01Layout()
         Dim lines = {"01-", "02-Chacara Velha", "03-Pedro", "04-Jatai", "05-GO", "06-Gleba 2", "07-77", "11-57", "12-10000", "13-A4H", "19-1", "20-1", "21-1", "22-ABCDM-001", "23-12.5", "24-", "25-500000", "26-8200000", "27-", "28-Vizinho", "29-", "30-", "31-", "41-01/02/2003", "42-100", "43-0.01", "44-12.5", "51-", "52-", "53-", "54-", "55-", "56-", "57-1", "58-", "59-", "60-3", "61-4 1", "71-Rita"}
         Open(lines, Sub(form)
                         Assert.Equal({"Chacara Velha", "Gleba 2", "57", "10000", "A4H", "Córrego Alegre", "Rita"}, {form.TXTIMOVEL.Text, form.TXTCOMARCA.Text, form.ComboBox4.Text, form.ComboBox5.Text, form.ComboBox6.Text, form.ComboBox7.Text, form.TXTRESPONSAVEL.Text})
@@ -181,7 +181,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I4_SalvarWritesThe00StarLayoutAndOpeningItGivesTheSameData()
+    Public Sub SalvarWritesThe00StarLayoutAndOpeningItGivesTheSameData()
         Dim first As String = Dialog.Folder & "um.MEM", second As String = Dialog.Folder & "dois.MEM"
         File.WriteAllLines(second, IncraLayout())
         Dim run As New Dialog
@@ -201,7 +201,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I5_EditingPointsAndSettingsGoesBackIntoTheRows()
+    Public Sub EditingPointsAndSettingsGoesBackIntoTheRows()
         StoreSquare()
         Dim form As FormMEMORIAL = Nothing
         Dialog.Run(Command(), Sub(f)
@@ -233,7 +233,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I6_ButtonsThatHandOffAtOnceStoreTheirCodeAndTheDataAndClose()
+    Public Sub ButtonsThatHandOffAtOnceStoreTheirCodeAndTheDataAndClose()
         StoreSquare()
         For Each pair In {("CMDNOVOSDADOS", 2), ("CMDSELECIONARPOLILINHA", 20), ("CMDIMPORTARPONTOS", 21), ("CMDEXPORTAXLS", 31), ("CMDCONFRONTANTES", 33), ("CMDVIDEOAULA", 14)}
             Dim run = Dialog.Run(Command(), Sub(f) CType(f, FormMEMORIAL).TXTCNS.Text = pair.Item1, Click(pair.Item1))
@@ -243,7 +243,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I7_AnEmptyRequiredFieldStopsWithItsMessage()
+    Public Sub AnEmptyRequiredFieldStopsWithItsMessage()
         StoreSquare()
         Dim fields = {"TXTIMOVEL", "TXTPROPRIETARIO", "TXTMUNICIPIO", "TXTESTADO", "TXTCOMARCA", "TXTMATRICULA", "ComboBox4", "ComboBox3", "ComboBox5", "ComboBox6", "ComboBox7"}
         Dim run = Dialog.Run(Command(), Sub(f)
@@ -270,7 +270,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I7_ButtonsThatCheckFirstStoreTheirCodeAndClose_AltitudesAfterYes()
+    Public Sub ButtonsThatCheckFirstStoreTheirCodeAndClose_AltitudesAfterYes()
         StoreSquare()
         For Each pair In {("CMDGERARMEMORIALDOCLSP", 5), ("CMDGERARMEMORIALRTFLSP", 55), ("CMDINSERIRFORMATO", 6), ("CMDPLANILHAODS", 91), ("CMDPLANILHAXLS", 92), ("CMDIAG", 7)}
             Dim run = Dialog.Run(Command(), Click(pair.Item1))
@@ -284,7 +284,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I7_QuadroAnaliticoComputesTheGeodeticAndLocalValues()
+    Public Sub QuadroAnaliticoComputesTheGeodeticAndLocalValues()
         StoreSquare()
         Dim run = Dialog.Run(Command(), Click("CMDQUADROANALITICO"))
         Assert.True(run.ClosedItself)
@@ -298,7 +298,7 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I7_AwayFromTheMeridianTheScaleFactorAndConvergenceGrow()
+    Public Sub AwayFromTheMeridianTheScaleFactorAndConvergenceGrow()
         StoreSquare(600000)
         Dialog.Run(Command(), Sub(f) CType(f.Controls.Find("RB2", True)(0), RadioButton).Checked = True, Click("CMDPLANILHAXLS"))
         Dim first = Vertex(0)
@@ -315,13 +315,13 @@ Public Class MEMORIALINCRATests
     End Sub
 
     <Fact>
-    Public Sub I8_BancoDeDadosTellsItsStateThenOpensFORMBD()
+    Public Sub BancoDeDadosTellsItsStateThenOpensFORMBD()
         Dim run = Dialog.Run(Command(), Click("CMDBD"))
         Assert.Equal({"*** MODULO EM DESENVOLVIMENTO. NÃO DISPONIVEL PARA USO! ***", "[form] FORMBD"}, run.Messages)
     End Sub
 
     <Fact>
-    Public Sub I9_SairSavesTheWholeStateAndCloses()
+    Public Sub SairSavesTheWholeStateAndCloses()
         StoreSquare()
         Dim run = Dialog.Run(Command(), Sub(f) CType(f, FormMEMORIAL).TXTMUNICIPIO.Text = "Anapolis", Click("CMDSAIR"))
         Assert.True(run.ClosedItself)

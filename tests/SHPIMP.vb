@@ -21,7 +21,7 @@ Public Class SHPIMPTests
     End Function
 
     <Fact>
-    Public Sub S1_StartsWithItsFixedDatumZoneAndHemisphere()
+    Public Sub StartsWithItsFixedDatumZoneAndHemisphere()
         Dialog.Run(Program(), Sub(f)
                                   Dim boxes = {"CBOX0", "CBOX1", "CBOX2"}.Select(Function(name) f.Controls.Find(name, True)(0)).ToList()
                                   Assert.Equal({"Sirgas2000", "23", "S"}, boxes.Select(Function(box) box.Text))
@@ -30,7 +30,7 @@ Public Class SHPIMPTests
     End Sub
 
     <Fact>
-    Public Sub S2_ImportWritesTheListingAndTheUtmPointsOfZone23()
+    Public Sub ImportWritesTheListingAndTheUtmPointsOfZone23()
         Dim shape As String = Dialog.Folder & "LOTE.SHP"
         Dim ring = New Coordinate() {New Coordinate(-45, -23.5), New Coordinate(-45, -23), New Coordinate(-44, -23), New Coordinate(-44, -23.5), New Coordinate(-45, -23.5)}
         Dim lote As New Feature(New Polygon(New LinearRing(ring)), New AttributesTable From {{"NOME", "Lote 7"}, {"AREA", 12.5}})
@@ -65,7 +65,7 @@ Public Class SHPIMPTests
     End Sub
 
     <Fact>
-    Public Sub S3_ExportStoresItsCodeAndTheNextStartBuildsThePolyline()
+    Public Sub ExportStoresItsCodeAndTheNextStartBuildsThePolyline()
         Dim points As String = Dialog.Folder & "saida.PTS"
         File.WriteAllLines(points, {"* REGISTRO: 1", "P1".PadRight(10) & "500000.000".PadLeft(20) & "7400000.000".PadLeft(20), "P2".PadRight(10) & "500100.500".PadLeft(20) & "7400000.000".PadLeft(20), "P3".PadRight(10) & "500100.500".PadLeft(20) & "7400200.250".PadLeft(20)})
         Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
@@ -91,7 +91,7 @@ Public Class SHPIMPTests
     End Sub
 
     <Fact>
-    Public Sub S4_SairStoresItsCodeAndCloses()
+    Public Sub SairStoresItsCodeAndCloses()
         Dim run = Dialog.Run(Program(), Sub(f) CType(f, FormSHPEXP).CMDEXIT.PerformClick())
         Assert.True(run.ClosedItself)
         Assert.Equal(9, Stored("ITIPO"))
