@@ -109,23 +109,17 @@ Module ModMEMORIAL
     Public MEMREG As String = "Software\Valnero\MEMORIALINCRA"
 
     Function CONVNUMMIL(VV As Double, DD As Integer) As String
-        Dim RR As String
-
         ' With pt-BR, "N" uses "." for thousands and "," for decimals, and DD sets the decimal
         ' places: 1234.5 with DD = 2 gives "1.234,50".
-        RR = VV.ToString("N" & DD, System.Globalization.CultureInfo.CreateSpecificCulture("pt-BR"))
-        Return RR
+        Return VV.ToString("N" & DD, System.Globalization.CultureInfo.CreateSpecificCulture("pt-BR"))
 
     End Function
 
     Function CONVSTRMIL(VV As String, DD As Integer) As String
-        Dim RR As String
-
         ' Val reads only "." as a decimal point and stops at the first character it cannot parse,
         ' so "1234.5" gives "1.234,50" but "1.234,5" is read as 1.234 and gives "1,23". Empty or
         ' non-numeric text becomes 0, giving "0,00".
-        RR = Val(VV).ToString("N" & DD, System.Globalization.CultureInfo.CreateSpecificCulture("pt-BR"))
-        Return RR
+        Return Val(VV).ToString("N" & DD, System.Globalization.CultureInfo.CreateSpecificCulture("pt-BR"))
 
     End Function
 End Module

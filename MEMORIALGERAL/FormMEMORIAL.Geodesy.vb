@@ -129,7 +129,7 @@ Partial Public Class FormMEMORIAL
         Dim ET1, ET2, ET3, ESTE As Double
         Dim FI0, DERIV, U1, U2, U3, U4, U5, C1, C2, C3, C4, C5, DFI, DFIS, FI As Double
         Dim RN1, T1, ETA, SEN1S, CONV1, CONV2, CONV3 As Double
-        Dim CONVG, CONVABS, CONVGR, CONVMIN, CONVMINI, CONVSEG, CONVSEGD, CONVDMS, VCONV As Double
+        Dim CONVG, CONVABS, CONVGR, CONVMIN, CONVMINI, CONVSEG, CONVSEGD, CONVDMS As Double
 
         LC = VLACM
         LONG1 = VLOCM
@@ -298,9 +298,8 @@ Partial Public Class FormMEMORIAL
         ' Packed as DD.MMSSss: 0.5125° east of the meridian in the south gives CONVGR 0, CONVMINI
         ' 30 and CONVSEG 45, so CONVDMS = -0.3045.
         CONVDMS = (CONVMINI / 100 + CONVGR + CONVSEGD) * Math.Sign(LONGDEC - VMC) * Math.Sign(LATDEC)
-        VCONV = CONVDMS
 
-        VCM = Format(VCONV, "+#00.000000;-#00.000000;-00.000000")
+        VCM = Format(CONVDMS, "+#00.000000;-#00.000000;-00.000000")
         ' The slices assume a sign (zero takes one from the format's third section), two degree
         ' digits and one separator. "-00.304500" yields "-00" and "30", with seconds rebuilt from
         ' CONVSEGD: -00°30'45.00" plus a trailing space.
@@ -419,11 +418,9 @@ Partial Public Class FormMEMORIAL
         ' when formatting and L_R restores the sign. 45.5125 with NCD 2 gives 45°30'45,00".
         Dim GRAUSA, MINUTOSA, SEGUNDOSA As Double
         Dim ANGSTR, MINSTR, L_R, SEGS2 As String
-        Dim VANG As Double
-        VANG = ANGDEC
-        GRAUSA = Fix(VANG)
-        MINUTOSA = Fix((VANG - GRAUSA) * 60)
-        SEGUNDOSA = ((VANG - GRAUSA) * 60 - MINUTOSA) * 60
+        GRAUSA = Fix(ANGDEC)
+        MINUTOSA = Fix((ANGDEC - GRAUSA) * 60)
+        SEGUNDOSA = ((ANGDEC - GRAUSA) * 60 - MINUTOSA) * 60
 
         ANGSTR = Math.Abs(GRAUSA)
         MINSTR = Format(Math.Abs(MINUTOSA), "00")
@@ -456,17 +453,17 @@ Partial Public Class FormMEMORIAL
         Select Case ISTR
         Case "LAT"
             L_R = "S"
-            If VANG > 0 Then L_R = "N"
+            If ANGDEC > 0 Then L_R = "N"
             FCDEGGMS = ANGSTR & "°" & MINSTR & Chr(39) & SEGS2 & L_R
 
         Case "LON"
             L_R = "W"
-            If VANG > 0 Then L_R = "E"
+            If ANGDEC > 0 Then L_R = "E"
             FCDEGGMS = ANGSTR & "°" & MINSTR & Chr(39) & SEGS2 & L_R
 
         Case Else
             L_R = ""
-            If VANG < 0 Then L_R = "-"
+            If ANGDEC < 0 Then L_R = "-"
             FCDEGGMS = L_R & ANGSTR & "°" & MINSTR & Chr(39) & SEGS2
 
         End Select

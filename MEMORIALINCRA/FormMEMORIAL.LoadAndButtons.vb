@@ -496,9 +496,7 @@ Partial Public Class FormMEMORIAL
     End Sub
 
     Private Sub ComboBox7_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox7.SelectedIndexChanged
-        Dim IDX As Integer
-        IDX = ComboBox7.SelectedIndex
-        IDATUM = IDX
+        IDATUM = ComboBox7.SelectedIndex
         ' SelectedIndex is -1 when the text matches no item; XDATUM then keeps its last value.
         If IDATUM >= 0 Then XDATUM = XLDATUM(IDATUM)
     End Sub

@@ -280,32 +280,30 @@ Partial Public Class FormMEMORIAL
     Public Function FCDEGGMS(ByVal ANGDEC As Double, ByVal NCD As Integer, ByVal ISTR As String) As String
         Dim ZDEG, ZMIN, ZSEG As Double
         Dim ZWDEG, ZWMIN, ZWSEG, ZWCARD, ZWRET As String
-        Dim ZAGORAG As Double
-        ZAGORAG = ANGDEC
         ' Fix truncates toward zero, so for negative angles the degrees, minutes and seconds all
         ' come out negative. Abs below strips those signs, and the sign is shown only by the
         ' cardinal letter or a leading "-".
-        ZDEG = Fix(ZAGORAG) 'graus
-        ZMIN = Fix((ZAGORAG - ZDEG) * 60) 'minutos
-        ZSEG = ((ZAGORAG - ZDEG) * 60 - ZMIN) * 60 'segundos
+        ZDEG = Fix(ANGDEC) 'graus
+        ZMIN = Fix((ANGDEC - ZDEG) * 60) 'minutos
+        ZSEG = ((ANGDEC - ZDEG) * 60 - ZMIN) * 60 'segundos
         ZWDEG = Math.Abs(ZDEG)
-        ZWMIN = Format(CDbl(Math.Abs(ZMIN)), "00")
+        ZWMIN = Format(Math.Abs(ZMIN), "00")
         ZWSEG = ""
         'segundos
         If NCD = -1 Then ZWSEG = ""
-        If NCD = 0 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00")
-        If NCD = 1 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00.0")
-        If NCD = 2 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00.00")
-        If NCD = 3 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00.000")
-        If NCD = 4 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00.0000")
-        If NCD = 5 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00.00000")
-        If NCD = 6 Then ZWSEG = Format(CDbl(Math.Abs(ZSEG)), "00.000000")
+        If NCD = 0 Then ZWSEG = Format(Math.Abs(ZSEG), "00")
+        If NCD = 1 Then ZWSEG = Format(Math.Abs(ZSEG), "00.0")
+        If NCD = 2 Then ZWSEG = Format(Math.Abs(ZSEG), "00.00")
+        If NCD = 3 Then ZWSEG = Format(Math.Abs(ZSEG), "00.000")
+        If NCD = 4 Then ZWSEG = Format(Math.Abs(ZSEG), "00.0000")
+        If NCD = 5 Then ZWSEG = Format(Math.Abs(ZSEG), "00.00000")
+        If NCD = 6 Then ZWSEG = Format(Math.Abs(ZSEG), "00.000000")
         ' Seconds that round up to "60", with any number of decimals, are carried away from zero
         ' into the minutes and degrees. For example, 10.99999 or -10.99999 with NCD 0 gives 59.964
         ' seconds, which formats as "60", so the result becomes 11°00'00".
         If Mid(ZWSEG, 1, 2) = "60" Then
             ZWSEG = "00" & Mid(ZWSEG, 3)
-            ZWMIN = Format(CDbl(Math.Abs(ZMIN) + 1), "00")
+            ZWMIN = Format(Math.Abs(ZMIN) + 1, "00")
             If ZWMIN = "60" Then
                 ZWMIN = "00"
                 ZWDEG = Math.Abs(ZDEG) + 1
@@ -322,15 +320,15 @@ Partial Public Class FormMEMORIAL
             Case "LAT"
                 ZWCARD = "S"
                 ' Only positive values get N or E, so zero is written as S or W.
-                If ZAGORAG > 0 Then ZWCARD = "N"
+                If ANGDEC > 0 Then ZWCARD = "N"
                 ZWRET = ZWDEG + "°" + ZWMIN + "'" + ZWSEG + ZWCARD
             Case "LON"
                 ZWCARD = "W"
-                If ZAGORAG > 0 Then ZWCARD = "E"
+                If ANGDEC > 0 Then ZWCARD = "E"
                 ZWRET = ZWDEG + "°" + ZWMIN + "'" + ZWSEG + ZWCARD
             Case Else
                 ZWCARD = ""
-                If ZAGORAG < 0 Then ZWCARD = "-"
+                If ANGDEC < 0 Then ZWCARD = "-"
                 ZWRET = ZWCARD + ZWDEG + "°" + ZWMIN + "'" + ZWSEG
         End Select
         FCDEGGMS = ZWRET

@@ -11,7 +11,7 @@ Partial Public Class FormMEMORIAL
         Dim M11, M12, M13, M14, M15, LAB, CLATB, CLATB2, CLATB3, MSS, MSS2, MSS4, EST1, EST3, MSS6, EST5 As Double
         Dim NORTE, ESTE, LOB, CLONB, CLONB2, CLONB3, RN As Double
         Dim VLAT, VLON, VM, VLOGRAU As Double
-        Dim M18, CGR, LA, LO, CLAT, SEG1, FI1, CLON, CLAT2, DERIV, CLON2, CLAT3, K1, CLON3, K2 As Double
+        Dim CGR, LA, LO, CLAT, SEG1, FI1, CLON, CLAT2, DERIV, CLON2, CLAT3, K1, CLON3, K2 As Double
         Dim K3, K4, K5, Q1, Q2, Q3, Q4, Q5, DFI, DFI2, FIP, GRSD, GRSC As Double
 
         '------------- LEITURA DOS DADOS INICIAIS ------------
@@ -257,10 +257,9 @@ Partial Public Class FormMEMORIAL
         ' M9 is the size only. The sign follows the side of the meridian and the hemisphere: east
         ' of it in the south, or west of it in the north, is negative.
         M15 = (M12 / 100 + M10 + M14) * Math.Sign(CLONB3 - VLOGRAU) * Math.Sign(CLAT3)
-        M18 = M15
 
         'FORMATA RESULTADOS
-        VCM = Format(M18, "+#00.000000;-#00.000000")
+        VCM = Format(M15, "+#00.000000;-#00.000000")
         ' M9 = 0.5125 east of the meridian in the south gives M12 = 30, M13 = 45, M15 = -0.3045,
         ' formatted "-00.304500", so VCM is -00°30'45.00". The Mid positions rely on that leading
         ' sign, which the format gives to every value.

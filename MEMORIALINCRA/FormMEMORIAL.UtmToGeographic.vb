@@ -8,8 +8,8 @@ Partial Public Class FormMEMORIAL
 #Region "CONVERSÕES DE COORDENADAS"
     'CONVERSÃO DE COORDENADAS PLANAS PARA GEOGRÁFICAS
     Private Sub CONVERTE_UTMGEO()
-        Dim RAIOA As Double, RAIOB As Double, EXCENTRIa As Double, E_LINHA As Double, CMC As Double
-        Dim n As Double, alfa As Double, b1 As Double, beta1 As Double, gama1 As Double, delta1 As Double, epsil1 As Double
+        Dim RAIOA As Double, RAIOB As Double, EXCENTRIa As Double, CMC As Double
+        Dim alfa As Double, b1 As Double, beta1 As Double, gama1 As Double, delta1 As Double, epsil1 As Double
         Dim zeta1 As Double, eta1 As Double, teta1 As Double, K0 As Double, RAIOLON As Double
         Dim X As Double, Y As Double
         Dim PHI1 As Double, beta As Double, N_GRAU As Double, LDA As Double, FI As Double, ETA As Double
@@ -59,15 +59,12 @@ Partial Public Class FormMEMORIAL
 
         ' First eccentricity from the semi-axes: e² = 1 - (b / a)².
         EXCENTRIa = Sqrt(1 - ((RAIOB / RAIOA) ^ 2))
-        ' E_LINHA is a copy of e, and the Newton steps use the two names interchangeably.
-        E_LINHA = EXCENTRIa
         'CONVERGÊNCIA MERIDIANA É ZERO POR SER FIXADO PELO MI
         ' CONFORME QUADRO 4.7 DA ESPECIICAÇÃO TÉCNICA DE ATLRRNAMENTO DO INCRA
         CMC = 0
 
         'Fator de escala na crista meridiana central
-        n = 0.9996
-        K0 = n
+        K0 = 0.9996
 
         PHI1 = (1 - Sqrt(1 - (EXCENTRIa * EXCENTRIa))) / (1 + Sqrt(1 - (EXCENTRIa * EXCENTRIa)))
 
@@ -122,45 +119,45 @@ Partial Public Class FormMEMORIAL
         auxEPSLON = ModXSGL.Sinh(EXCENTRIa * ATanH(EXCENTRIa * AUX1 / Sqrt(1 + (AUX1 ^ 2))))
         AUX2 = (AUX1 * Sqrt(1 + (auxEPSLON ^ 2))) - (auxEPSLON * (Sqrt(1 + (AUX1 ^ 2)))) - SINALLON
         ' LDA is the derivative of AUX2 with respect to AUX1. The later blocks repeat the same
-        ' pair using E_LINHA, which must stay equal to EXCENTRIa.
+        ' pair.
         LDA = (((Sqrt((1 + (auxEPSLON ^ 2)) * (1 + (AUX1 ^ 2)))) - (auxEPSLON * AUX1)) * (1 - (EXCENTRIa ^ 2))) * (Sqrt(1 + (AUX1 ^ 2))) / (1 + (1 - (EXCENTRIa ^ 2)) * (AUX1 ^ 2))
         AUX4 = AUX1 - (AUX2 / LDA)
         '---------------------------------------
         'AUX, AUXEPSLON, AUX2, LDA/AUX4
-        AUX5 = ModXSGL.Sinh(E_LINHA * ATanH(E_LINHA * AUX4 / Sqrt(1 + (AUX4 ^ 2)))) 'AUXEPS//AUX5
+        AUX5 = ModXSGL.Sinh(EXCENTRIa * ATanH(EXCENTRIa * AUX4 / Sqrt(1 + (AUX4 ^ 2)))) 'AUXEPS//AUX5
         AUX6 = (AUX4 * Sqrt(1 + (AUX5 ^ 2))) - (AUX5 * (Sqrt(1 + (AUX4 ^ 2)))) - SINALLON
-        AUX7 = (((Sqrt((1 + (AUX5 ^ 2)) * (1 + (AUX4 ^ 2)))) - (AUX5 * AUX4)) * (1 - (E_LINHA ^ 2))) * (Sqrt(1 + (AUX4 ^ 2))) / (1 + (1 - (E_LINHA ^ 2)) * (AUX4 ^ 2))
+        AUX7 = (((Sqrt((1 + (AUX5 ^ 2)) * (1 + (AUX4 ^ 2)))) - (AUX5 * AUX4)) * (1 - (EXCENTRIa ^ 2))) * (Sqrt(1 + (AUX4 ^ 2))) / (1 + (1 - (EXCENTRIa ^ 2)) * (AUX4 ^ 2))
         AUX8 = AUX4 - (AUX6 / AUX7)
         '---------------------------------------
         'AUX, AUXEPSLON, AUX2, LDA/AUX4
-        AUX9 = ModXSGL.Sinh(E_LINHA * ATanH(E_LINHA * AUX8 / Sqrt(1 + (AUX8 ^ 2)))) 'AUXEPS//AUX5
+        AUX9 = ModXSGL.Sinh(EXCENTRIa * ATanH(EXCENTRIa * AUX8 / Sqrt(1 + (AUX8 ^ 2)))) 'AUXEPS//AUX5
         AUX10 = (AUX8 * Sqrt(1 + (AUX9 ^ 2))) - (AUX9 * (Sqrt(1 + (AUX8 ^ 2)))) - SINALLON
-        AUX11 = (((Sqrt((1 + (AUX9 ^ 2)) * (1 + (AUX8 ^ 2)))) - (AUX9 * AUX8)) * (1 - (E_LINHA ^ 2))) * (Sqrt(1 + (AUX8 ^ 2))) / (1 + (1 - (E_LINHA ^ 2)) * (AUX8 ^ 2))
+        AUX11 = (((Sqrt((1 + (AUX9 ^ 2)) * (1 + (AUX8 ^ 2)))) - (AUX9 * AUX8)) * (1 - (EXCENTRIa ^ 2))) * (Sqrt(1 + (AUX8 ^ 2))) / (1 + (1 - (EXCENTRIa ^ 2)) * (AUX8 ^ 2))
         AUX12 = AUX8 - (AUX10 / AUX11)
         '---------------------------------------
         'AUX, AUXEPSLON, AUX2, LDA/AUX4
-        AUX13 = ModXSGL.Sinh(E_LINHA * ATanH(E_LINHA * AUX12 / Sqrt(1 + (AUX12 ^ 2)))) 'AUXEPS//AUX5
+        AUX13 = ModXSGL.Sinh(EXCENTRIa * ATanH(EXCENTRIa * AUX12 / Sqrt(1 + (AUX12 ^ 2)))) 'AUXEPS//AUX5
         AUX14 = (AUX12 * Sqrt(1 + (AUX13 ^ 2))) - (AUX13 * (Sqrt(1 + (AUX12 ^ 2)))) - SINALLON
-        AUX15 = (((Sqrt((1 + (AUX13 ^ 2)) * (1 + (AUX12 ^ 2)))) - (AUX13 * AUX12)) * (1 - (E_LINHA ^ 2))) * (Sqrt(1 + (AUX12 ^ 2))) / (1 + (1 - (E_LINHA ^ 2)) * (AUX12 ^ 2))
+        AUX15 = (((Sqrt((1 + (AUX13 ^ 2)) * (1 + (AUX12 ^ 2)))) - (AUX13 * AUX12)) * (1 - (EXCENTRIa ^ 2))) * (Sqrt(1 + (AUX12 ^ 2))) / (1 + (1 - (EXCENTRIa ^ 2)) * (AUX12 ^ 2))
         AUX16 = AUX12 - (AUX14 / AUX15)
         '---------------------------------------
         'AUX, AUXEPSLON, AUX2, LDA/AUX4
-        AUX17 = ModXSGL.Sinh(E_LINHA * ATanH(E_LINHA * AUX16 / Sqrt(1 + (AUX16 ^ 2)))) 'AUXEPS//AUX5
+        AUX17 = ModXSGL.Sinh(EXCENTRIa * ATanH(EXCENTRIa * AUX16 / Sqrt(1 + (AUX16 ^ 2)))) 'AUXEPS//AUX5
         AUX18 = (AUX16 * Sqrt(1 + (AUX17 ^ 2))) - (AUX17 * (Sqrt(1 + (AUX16 ^ 2)))) - SINALLON
-        AUX19 = (((Sqrt((1 + (AUX17 ^ 2)) * (1 + (AUX16 ^ 2)))) - (AUX17 * AUX16)) * (1 - (E_LINHA ^ 2))) * (Sqrt(1 + (AUX16 ^ 2))) / (1 + (1 - (E_LINHA ^ 2)) * (AUX16 ^ 2))
+        AUX19 = (((Sqrt((1 + (AUX17 ^ 2)) * (1 + (AUX16 ^ 2)))) - (AUX17 * AUX16)) * (1 - (EXCENTRIa ^ 2))) * (Sqrt(1 + (AUX16 ^ 2))) / (1 + (1 - (EXCENTRIa ^ 2)) * (AUX16 ^ 2))
         AUX20 = AUX16 - (AUX18 / AUX19)
         '---------------------------------------
         'AUX, AUXEPSLON, AUX2, LDA/AUX4
-        AUX21 = ModXSGL.Sinh(E_LINHA * ATanH(E_LINHA * AUX20 / Sqrt(1 + (AUX20 ^ 2)))) 'AUXEPS//AUX5
+        AUX21 = ModXSGL.Sinh(EXCENTRIa * ATanH(EXCENTRIa * AUX20 / Sqrt(1 + (AUX20 ^ 2)))) 'AUXEPS//AUX5
         AUX22 = (AUX20 * Sqrt(1 + (AUX21 ^ 2))) - (AUX21 * (Sqrt(1 + (AUX20 ^ 2)))) - SINALLON
-        AUX23 = (((Sqrt((1 + (AUX21 ^ 2)) * (1 + (AUX20 ^ 2)))) - (AUX21 * AUX20)) * (1 - (E_LINHA ^ 2))) * (Sqrt(1 + (AUX20 ^ 2))) / (1 + (1 - (E_LINHA ^ 2)) * (AUX20 ^ 2))
+        AUX23 = (((Sqrt((1 + (AUX21 ^ 2)) * (1 + (AUX20 ^ 2)))) - (AUX21 * AUX20)) * (1 - (EXCENTRIa ^ 2))) * (Sqrt(1 + (AUX20 ^ 2))) / (1 + (1 - (EXCENTRIa ^ 2)) * (AUX20 ^ 2))
         AUX24 = AUX20 - (AUX22 / AUX23)
 
         '---------------------------------------
         'AUX, AUXEPSLON, AUX2, LDA/AUX4
-        AUX25 = ModXSGL.Sinh(E_LINHA * ATanH(E_LINHA * AUX24 / Sqrt(1 + (AUX24 ^ 2)))) 'AUXEPS//AUX5
+        AUX25 = ModXSGL.Sinh(EXCENTRIa * ATanH(EXCENTRIa * AUX24 / Sqrt(1 + (AUX24 ^ 2)))) 'AUXEPS//AUX5
         AUX26 = (AUX24 * Sqrt(1 + (AUX25 ^ 2))) - (AUX25 * (Sqrt(1 + (AUX24 ^ 2)))) - SINALLON
-        AUX27 = (((Sqrt((1 + (AUX25 ^ 2)) * (1 + (AUX24 ^ 2)))) - (AUX25 * AUX24)) * (1 - (E_LINHA ^ 2))) * (Sqrt(1 + (AUX24 ^ 2))) / (1 + (1 - (E_LINHA ^ 2)) * (AUX24 ^ 2))
+        AUX27 = (((Sqrt((1 + (AUX25 ^ 2)) * (1 + (AUX24 ^ 2)))) - (AUX25 * AUX24)) * (1 - (EXCENTRIa ^ 2))) * (Sqrt(1 + (AUX24 ^ 2))) / (1 + (1 - (EXCENTRIa ^ 2)) * (AUX24 ^ 2))
         AUX28 = AUX24 - (AUX26 / AUX27)
 
         '-----------------------

@@ -111,20 +111,15 @@ Module ModMEMORIAL
     ''' gives "1.234,568" and with DD = 0 gives "1.235".
     ''' </summary>
     Function CONVNUMMIL(ByVal VV As Double, ByVal DD As Integer) As String
-        Dim YY As String
         ' "N2"  por exemplo   3.333,32
         ' "N3"  por exemplo   2.333,123
-        YY = VV.ToString("N" & DD, System.Globalization.CultureInfo.CreateSpecificCulture("pt-BR"))
-        CONVNUMMIL = YY
+        CONVNUMMIL = VV.ToString("N" & DD, System.Globalization.CultureInfo.CreateSpecificCulture("pt-BR"))
     End Function
 
     Function CONVSTRMIL(ByVal VV As String, ByVal DD As Integer) As String
-        Dim YY As String, XX As Double
         ' Val reads only a dot as the decimal separator and stops at the first character it cannot
         ' parse, so "12.5" gives 12.5, "12,5" gives 12, and empty or non-numeric text gives 0.
-        XX = Val(VV)
-        YY = XX.ToString("N" & DD, System.Globalization.CultureInfo.CreateSpecificCulture("pt-BR"))
-        CONVSTRMIL = YY
+        CONVSTRMIL = Val(VV).ToString("N" & DD, System.Globalization.CultureInfo.CreateSpecificCulture("pt-BR"))
     End Function
 
 End Module

@@ -610,46 +610,34 @@ Module ModXSGL
 
     Public Function Sinh(ByVal X As Double) As Double
         ' Retorna o Valor do Seno Hiperbólico de X
-        Dim XS As Double
-        XS = (Math.Exp(X) - Math.Exp(-X)) / 2
-        Sinh = XS
+        Sinh = (Math.Exp(X) - Math.Exp(-X)) / 2
     End Function
 
     Public Function Asin(ByVal X As Double) As Double
         ' Retorna o Valor da Função Arco Seno de X
-        Dim XA As Double
         ' When |X| = 1 this divides by zero, and Atan of the infinite result still yields ±π/2.
-        XA = Math.Atan(X / Math.Sqrt(-X * X + 1))
-        Asin = XA
+        Asin = Math.Atan(X / Math.Sqrt(-X * X + 1))
     End Function
 
     Public Function Cosh(ByVal X As Double) As Double
         ' Retorna o Valor do Cosseno Hiperbólico de X
-        Dim XS As Double
-        XS = (Math.Exp(X) + Math.Exp(-X)) / 2
-        Cosh = XS
+        Cosh = (Math.Exp(X) + Math.Exp(-X)) / 2
     End Function
 
     Public Function Asinh(ByVal X As Double) As Double
         ' Retorna o Valor do Arco Seno Hiperbólico de X
-        Dim XS As Double
-        XS = Math.Log(X + Math.Sqrt(X * X + 1))
-        Asinh = XS
+        Asinh = Math.Log(X + Math.Sqrt(X * X + 1))
     End Function
 
     Public Function Atanh(ByVal X As Double) As Double
         ' Retorna o Valor do Arco Tangente Hiperbólico de X
-        Dim XS As Double
         ' When |X| = 1 the result is infinite.
-        XS = Math.Log((1 + X) / (1 - X)) / 2
-        Atanh = XS
+        Atanh = Math.Log((1 + X) / (1 - X)) / 2
     End Function
 
     Public Function Tanh(ByVal X As Double) As Double
         ' Retorna o Valor da Tangente Hiperbólica de X
-        Dim XS As Double
-        XS = (Math.Exp(X) - Math.Exp(-X)) / (Math.Exp(X) + Math.Exp(-X))
-        Tanh = XS
+        Tanh = (Math.Exp(X) - Math.Exp(-X)) / (Math.Exp(X) + Math.Exp(-X))
     End Function
 
     Public Function ArcoTangente(ByVal X0 As Double, ByVal Y0 As Double, ByVal X1 As Double, ByVal Y1 As Double) As Double

@@ -31,7 +31,7 @@ Module ModMEMORIAL
     Public Function CONVSTRMIL(ByVal VV As String, ByVal DD As Integer) As String
         ' Val reads only a leading number with "." as the decimal point and gives 0 for empty or
         ' non-numeric text, so "1234.5" with DD=2 becomes "1.234,50".
-        CONVSTRMIL = CStr(Val(VV).ToString("N" & DD, CultureInfo.CreateSpecificCulture("pt-BR")))
+        CONVSTRMIL = Val(VV).ToString("N" & DD, CultureInfo.CreateSpecificCulture("pt-BR"))
     End Function
 
 End Module
