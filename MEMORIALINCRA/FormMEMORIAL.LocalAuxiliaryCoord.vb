@@ -21,7 +21,7 @@ Partial Public Class FormMEMORIAL
         PCF4 = PCH4
         PCG6 = PCI4
 
-        PI = 3.14159265358979
+        PI = XPi
 
         Dim PT_X As Double, PT_Y As Double, PCDO, PCDM As Double, PCDN As Double, PCDA5 As Double, PCDB5 As Double
         Dim MER_CENT As Double, PCDO1 As Double, PCDO2 As Double, PCDO3 As Double, PCDO4 As Double, PCDO5 As Double
@@ -40,7 +40,7 @@ Partial Public Class FormMEMORIAL
         ' Metres per degree of meridian arc, used to turn the northing distance into a first
         ' latitude guess.
         PCDM = PCDO * PCA5 * (1 - (PCA5 ^ 2 - PCD5 ^ 2) / PCA5 ^ 2) * PI / 180
-        MER_CENT = PT_Y / 0.9996 * (1 / PCDM)
+        MER_CENT = PT_Y / Kº * (1 / PCDM)
             PCDA5 = ((3 / 4) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 2 + (15 / 16) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 4 + (525 / 512) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 6 + (2205 / 2048) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 8 + (72765 / 65536) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 10)
             PCDB5 = (15 / 64) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 4 + (105 / 256) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 6 + (2205 / 4096) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 8 + (10395 / 16384) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 10
             PCE4 = (35 / 512) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 6 + (315 / 2048) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 8 + (31185 / 131072) * (Math.Sqrt((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5) ^ 10
@@ -54,11 +54,11 @@ Partial Public Class FormMEMORIAL
         PCDO5 = (PCG5 * PCA5 * (1 - (((PCA5 ^ 2) - (PCD5 ^ 2)) / PCA5 ^ 2)) / 10)
         ' Fixed-point refinement of the footpoint latitude, run exactly five times with no
         ' convergence test; LAT5 is the value used from here on.
-        LAT1 = 1 / PCDM * ((PT_Y / 0.9996) + PCDO1 * Math.Sin(2 * RADIANOS(MER_CENT)) - PCDO2 * Math.Sin(4 * RADIANOS(MER_CENT)) + PCDO3 * Math.Sin(6 * RADIANOS(MER_CENT)) - PCDO4 * Math.Sin(8 * RADIANOS(MER_CENT)) + PCDO5 * Math.Sin(10 * RADIANOS(MER_CENT)))
-        LAT2 = 1 / PCDM * ((PT_Y / 0.9996) + PCDO1 * Math.Sin(2 * RADIANOS(LAT1)) - PCDO2 * Math.Sin(4 * RADIANOS(LAT1)) + PCDO3 * Math.Sin(6 * RADIANOS(LAT1)) - PCDO4 * Math.Sin(8 * RADIANOS(LAT1)) + PCDO5 * Math.Sin(10 * RADIANOS(LAT1)))
-        LAT3 = 1 / PCDM * ((PT_Y / 0.9996) + PCDO1 * Math.Sin(2 * RADIANOS(LAT2)) - PCDO2 * Math.Sin(4 * RADIANOS(LAT2)) + PCDO3 * Math.Sin(6 * RADIANOS(LAT2)) - PCDO4 * Math.Sin(8 * RADIANOS(LAT2)) + PCDO5 * Math.Sin(10 * RADIANOS(LAT2)))
-        LAT4 = 1 / PCDM * ((PT_Y / 0.9996) + PCDO1 * Math.Sin(2 * RADIANOS(LAT3)) - PCDO2 * Math.Sin(4 * RADIANOS(LAT3)) + PCDO3 * Math.Sin(6 * RADIANOS(LAT3)) - PCDO4 * Math.Sin(8 * RADIANOS(LAT3)) + PCDO5 * Math.Sin(10 * RADIANOS(LAT3)))
-        LAT5 = 1 / PCDM * ((PT_Y / 0.9996) + PCDO1 * Math.Sin(2 * RADIANOS(LAT4)) - PCDO2 * Math.Sin(4 * RADIANOS(LAT4)) + PCDO3 * Math.Sin(6 * RADIANOS(LAT4)) - PCDO4 * Math.Sin(8 * RADIANOS(LAT4)) + PCDO5 * Math.Sin(10 * RADIANOS(LAT4)))
+        LAT1 = 1 / PCDM * ((PT_Y / Kº) + PCDO1 * Math.Sin(2 * RADIANOS(MER_CENT)) - PCDO2 * Math.Sin(4 * RADIANOS(MER_CENT)) + PCDO3 * Math.Sin(6 * RADIANOS(MER_CENT)) - PCDO4 * Math.Sin(8 * RADIANOS(MER_CENT)) + PCDO5 * Math.Sin(10 * RADIANOS(MER_CENT)))
+        LAT2 = 1 / PCDM * ((PT_Y / Kº) + PCDO1 * Math.Sin(2 * RADIANOS(LAT1)) - PCDO2 * Math.Sin(4 * RADIANOS(LAT1)) + PCDO3 * Math.Sin(6 * RADIANOS(LAT1)) - PCDO4 * Math.Sin(8 * RADIANOS(LAT1)) + PCDO5 * Math.Sin(10 * RADIANOS(LAT1)))
+        LAT3 = 1 / PCDM * ((PT_Y / Kº) + PCDO1 * Math.Sin(2 * RADIANOS(LAT2)) - PCDO2 * Math.Sin(4 * RADIANOS(LAT2)) + PCDO3 * Math.Sin(6 * RADIANOS(LAT2)) - PCDO4 * Math.Sin(8 * RADIANOS(LAT2)) + PCDO5 * Math.Sin(10 * RADIANOS(LAT2)))
+        LAT4 = 1 / PCDM * ((PT_Y / Kº) + PCDO1 * Math.Sin(2 * RADIANOS(LAT3)) - PCDO2 * Math.Sin(4 * RADIANOS(LAT3)) + PCDO3 * Math.Sin(6 * RADIANOS(LAT3)) - PCDO4 * Math.Sin(8 * RADIANOS(LAT3)) + PCDO5 * Math.Sin(10 * RADIANOS(LAT3)))
+        LAT5 = 1 / PCDM * ((PT_Y / Kº) + PCDO1 * Math.Sin(2 * RADIANOS(LAT4)) - PCDO2 * Math.Sin(4 * RADIANOS(LAT4)) + PCDO3 * Math.Sin(6 * RADIANOS(LAT4)) - PCDO4 * Math.Sin(8 * RADIANOS(LAT4)) + PCDO5 * Math.Sin(10 * RADIANOS(LAT4)))
         LAT_TAN = Math.Tan(RADIANOS(LAT5) * Math.Sign(LAT5))
         ' PCDM is reused here, so the metres-per-degree value must not be needed after this point.
         PCDM = 720 * (PCA5 / Math.Sqrt(1 - (((PCA5 ^ 2 - PCD5 ^ 2) / PCA5 ^ 2)) * ((Math.Sin(RADIANOS(LAT5)))) ^ 2)) ^ 6
@@ -109,7 +109,7 @@ Partial Public Class FormMEMORIAL
         R21 = (Math.Tan(RADIANOS(LAT5)) / ((PCA5 / Math.Sqrt(1 - ((((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2)) / (PCA5))) ^ 2 * (Math.Sin(RADIANOS(LAT5))) ^ 2))) * 0.0000048481368110763600)) * 1.0004001600640255 * 1000000
 
         R22 = (Math.Tan(RADIANOS(LAT5)) / (3 * ((PCA5 / Math.Sqrt(1 - ((((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2)) / (PCA5))) ^ 2 * (Math.Sin(RADIANOS(LAT5))) ^ 2))) ^ 3) * 0.0000048481368110763600)) * (1 + ((Math.Tan(RADIANOS(LAT5)) ^ 2)) - (((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2)) / PCD5) ^ 2) * (Math.Cos(RADIANOS(LAT5))) ^ 2 - 2 * (((Math.Sqrt(PCA5 ^ 2 - PCD5 ^ 2)) / PCD5) ^ 4) * (Math.Cos(RADIANOS(LAT5))) ^ 4) * 1.001200960640384 * 1.0E+18
-        PCDE5 = 0.9996
+        PCDE5 = Kº
         PCDF5 = 1
         ' The scale factor is evaluated at the midpoint between this point and PCL8/PCN8, measured
         ' relative to the central meridian.

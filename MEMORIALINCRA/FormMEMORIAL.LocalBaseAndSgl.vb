@@ -33,7 +33,7 @@ Partial Public Class FormMEMORIAL
         PCF21 = PCA10  '  coordenada X ou E
         PCG19 = PCD10  ' coordenada Y ou N
 
-        PI = 3.14159265358979
+        PI = XPi
 
         ' Absolute distance from the central meridian, so E 487,250 gives 12,750 m. Which side the
         ' point lies on is decided later by testing PCA10 against 500000.
@@ -61,7 +61,7 @@ Partial Public Class FormMEMORIAL
 
         ' First footpoint-latitude guess in degrees, ignoring the sine terms. For example,
         ' 2,600,000 / 0.9996 / 111,133 gives about 23.41.
-        PCB21 = (PCG21 / 0.9996) * (1 / PCF23) 'mi1
+        PCB21 = (PCG21 / Kº) * (1 / PCF23) 'mi1
 
 
         PCB22 = (0.75 * ((Sqrt((PCD20 ^ 2) - (PCD21 ^ 2)) / PCD20) ^ 2) + _
@@ -95,24 +95,24 @@ Partial Public Class FormMEMORIAL
         ' Fixed-point refinement of the footpoint latitude. Each of the five passes (PCC22, MIL,
         ' MIL2, MIL3, MIL5) feeds the previous value into the same arc series. There is no
         ' convergence test, so the precision depends on the number of passes.
-        PCC22 = (1 / PCF23) * ((PCG21 / 0.9996) + PCG22 * Sin((2 * RADIANOS(PCB21))) - PCH22 * Sin(4 * RADIANOS(PCB21)) + _
+        PCC22 = (1 / PCF23) * ((PCG21 / Kº) + PCG22 * Sin((2 * RADIANOS(PCB21))) - PCH22 * Sin(4 * RADIANOS(PCB21)) + _
         PCI22 * Sin(6 * RADIANOS(PCB21)) - PCJ22 * Sin(8 * RADIANOS(PCB21)) + PCK22 * Sin(10 * RADIANOS(PCB21)))
 
         Dim MIL, MIL2, MIL3, MIL5 As Double
 
-        MIL = (1 / PCF23) * ((PCG21 / 0.9996) + PCG22 * Sin((2 * RADIANOS(PCC22))) - _
+        MIL = (1 / PCF23) * ((PCG21 / Kº) + PCG22 * Sin((2 * RADIANOS(PCC22))) - _
         PCH22 * Sin(4 * RADIANOS(PCC22)) + PCI22 * Sin(6 * RADIANOS(PCC22)) - PCJ22 * _
         Sin(8 * RADIANOS(PCC22)) + PCK22 * Sin(10 * RADIANOS(PCC22)))
 
-        MIL2 = (1 / PCF23) * ((PCG21 / 0.9996) + PCG22 * Sin((2 * RADIANOS(MIL))) - _
+        MIL2 = (1 / PCF23) * ((PCG21 / Kº) + PCG22 * Sin((2 * RADIANOS(MIL))) - _
         PCH22 * Sin(4 * RADIANOS(MIL)) + PCI22 * Sin(6 * RADIANOS(MIL)) - PCJ22 * _
         Sin(8 * RADIANOS(MIL)) + PCK22 * Sin(10 * RADIANOS(MIL)))
 
-        MIL3 = (1 / PCF23) * ((PCG21 / 0.9996) + PCG22 * Sin((2 * RADIANOS(MIL2))) - _
+        MIL3 = (1 / PCF23) * ((PCG21 / Kº) + PCG22 * Sin((2 * RADIANOS(MIL2))) - _
         PCH22 * Sin(4 * RADIANOS(MIL2)) + PCI22 * Sin(6 * RADIANOS(MIL2)) - PCJ22 * _
         Sin(8 * RADIANOS(MIL2)) + PCK22 * Sin(10 * RADIANOS(MIL2)))
 
-        MIL5 = (1 / PCF23) * ((PCG21 / 0.9996) + PCG22 * Sin((2 * RADIANOS(MIL3))) - _
+        MIL5 = (1 / PCF23) * ((PCG21 / Kº) + PCG22 * Sin((2 * RADIANOS(MIL3))) - _
         PCH22 * Sin(4 * RADIANOS(MIL3)) + PCI22 * Sin(6 * RADIANOS(MIL3)) - PCJ22 * _
         Sin(8 * RADIANOS(MIL3)) + PCK22 * Sin(10 * RADIANOS(MIL3)))
 
@@ -219,7 +219,7 @@ Partial Public Class FormMEMORIAL
 
         Dim PCB31, PCD31, PCC31 As Double
 
-        PCB31 = (0.9996 / (Sqrt(1 - ((Cos(RADIANOS(PCC30))) * (Sin(RADIANOS(PCB30 - PCE21 * Math.Sign(PCE21))))) ^ 2)))
+        PCB31 = (Kº / (Sqrt(1 - ((Cos(RADIANOS(PCC30))) * (Sin(RADIANOS(PCB30 - PCE21 * Math.Sign(PCE21))))) ^ 2)))
 
         PCD31 = PCD20 * Sqrt(1 - (PCD20 ^ 2 - PCD21 ^ 2) / (PCD20 ^ 2)) / (1 - (PCD20 ^ 2 - PCD21 ^ 2) / (PCD20 ^ 2) * Sin(RADIANOS(PCC30)) ^ 2)
 

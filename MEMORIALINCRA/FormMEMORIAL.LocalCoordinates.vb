@@ -132,7 +132,7 @@ Partial Public Class FormMEMORIAL
 
         ' The arc series is odd in latitude; multiplying by Sign(CLAT3) keeps it positive in the
         ' south. 0.9996 is the central scale factor.
-        MSS = 0.9996 * (GRA * (1 - FKL) * (FKD4 * (CLAT3 * PI / 180) - 0.5 * B10 *
+        MSS = Kº * (GRA * (1 - FKL) * (FKD4 * (CLAT3 * PI / 180) - 0.5 * B10 *
               Math.Sin(2 * RADIANOS(CLAT3)) +
               0.25 * FKD6 * Math.Sin(4 * RADIANOS(CLAT3)) -
               (1 / 6) * B46 * Math.Sin(6 * RADIANOS(CLAT3)) +
@@ -165,7 +165,7 @@ Partial Public Class FormMEMORIAL
                Math.Cos(RADIANOS(CLAT3 * Math.Sign(CLAT3))) ^ 3 / 24 *
                (5 - Math.Tan(RADIANOS(CLAT3 * Math.Sign(CLAT3))) ^ 2 +
                 9 * FKEL2 * Math.Cos(RADIANOS(CLAT3 * Math.Sign(CLAT3))) ^ 2 +
-                4 * FKEL2 ^ 2 * Math.Cos(RADIANOS(CLAT3 * Math.Sign(CLAT3))) ^ 4) * 0.9996 * 1.0E+16 *
+                4 * FKEL2 ^ 2 * Math.Cos(RADIANOS(CLAT3 * Math.Sign(CLAT3))) ^ 4) * Kº * 1.0E+16 *
                ((CLON3 - VLOGRAU) * 3600 * 0.0001 * Math.Sign((CLON3 - VLOGRAU) * 3600 * 0.0001)) ^ 4
 
         MSS6 = 1.29852166793243E-32 * RN *
@@ -173,14 +173,14 @@ Partial Public Class FormMEMORIAL
                 (61 - 58 * Math.Tan(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2 +
                  Math.Tan(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 4 +
                  270 * FKEL2 * Math.Cos(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2 -
-                 330 * FKEL2 * Math.Sin(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2) * 0.9996 * 1.0E+24) *
+                 330 * FKEL2 * Math.Sin(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2) * Kº * 1.0E+24) *
                (0.0001 * (VLOGRAU * Math.Sign(VLOGRAU) - CLONB3 * Math.Sign(CLONB3)) * 3600 *
                 Math.Sign(0.0001 * (CLONB3 * Math.Sign(VLOGRAU) - VLOGRAU * Math.Sign(CLONB3)) * 3600)) ^ 6
 
         NORTE = MSS + MSS2 + MSS4 + MSS6
         ' B22 * CGR is the arc per radian and 0.9996 removes the scale applied in MSS, so FI1 is a
         ' first latitude estimate in radians.
-        FI1 = NORTE / (0.9996 * B22 * CGR)
+        FI1 = NORTE / (Kº * B22 * CGR)
         B24 = FKD6 * GRA * (1 - FKL) / 4
         B25 = B46 * GRA * (1 - FKL) / 6
         B26 = B47 * GRA * (1 - FKL) / 8
@@ -201,12 +201,12 @@ Partial Public Class FormMEMORIAL
         ' M5 to M7.
         DFI2 = DFI + Q1 * DFI ^ 2 + Q2 * DFI ^ 3 + Q3 * DFI ^ 4 + Q4 * DFI ^ 5 + Q5 * DFI ^ 6
 
-        EST1 = RN * Math.Cos(RADIANOS(CLATB3 * Math.Sign(CLATB3))) * 4.84813681107636E-06 * 0.9996 * 10000 *
+        EST1 = RN * Math.Cos(RADIANOS(CLATB3 * Math.Sign(CLATB3))) * 4.84813681107636E-06 * Kº * 10000 *
                ((CLONB3 - VLOGRAU) * 3600 * 0.0001 * Math.Sign((CLONB3 - VLOGRAU) * 3600 * 0.0001))
 
         EST3 = 1.13952694919095E-16 * RN * (Math.Cos(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 3 / 6) *
                (1 - Math.Tan(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2 +
-                FKEL2 * Math.Cos(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2) * 0.9996 * 1.0E+12 *
+                FKEL2 * Math.Cos(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2) * Kº * 1.0E+12 *
                (0.0001 * (VLOGRAU * Math.Sign(VLOGRAU) - CLONB3 * Math.Sign(CLONB3)) * 3600) ^ 3 *
                Math.Sign(0.0001 * (VLOGRAU * Math.Sign(VLOGRAU) - CLONB3 * Math.Sign(CLONB3)) * 3600)
 
@@ -214,7 +214,7 @@ Partial Public Class FormMEMORIAL
                (5 - 18 * Math.Tan(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2 +
                 Math.Tan(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 4 +
                 14 * FKEL2 * Math.Cos(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2 -
-                58 * FKEL2 * Math.Sin(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2) * 0.9996 * 1.0E+20 *
+                58 * FKEL2 * Math.Sin(RADIANOS(CLATB3 * Math.Sign(CLATB3))) ^ 2) * Kº * 1.0E+20 *
                (0.0001 * (VLOGRAU * Math.Sign(VLOGRAU) - CLONB3 * Math.Sign(CLONB3)) * 3600 *
                 Math.Sign(0.0001 * (VLOGRAU * Math.Sign(VLOGRAU) - CLONB3 * Math.Sign(CLONB3)) * 3600)) ^ 5
 
@@ -235,7 +235,7 @@ Partial Public Class FormMEMORIAL
         M6 = (1 + TGT ^ 2 - NT ^ 2 - 2 * NT ^ 4) * (-1) * ESTE ^ 3 * (Math.Tan(FIP) / (3 * B3 ^ 3 * SEG1 * 0.9988004799360002))
 
         '1.2 CÁLCULO DA PORÇÃO DO ARCO DO MERIDIANO
-        M7 = Math.Tan(FIP) / (B3 * SEG1 * 0.9996) * ESTE
+        M7 = Math.Tan(FIP) / (B3 * SEG1 * Kº) * ESTE
 
         '2 TERMO PRINCIPAL
         M8 = (M5 + M6 + M7) / 3600
@@ -293,7 +293,7 @@ Partial Public Class FormMEMORIAL
 
         'INICIO DA ROTINA CALCULO DE COORDENADAS e LOCALIZAÇÃO
 
-        PI = 3.14159265358979
+        PI = XPi
 
         Cod_DATUM = "*"
         'DEFINE OS PONTOS PRINCIPAIS DO ELIPSÓIDE

@@ -77,14 +77,14 @@ Partial Public Class FormMEMORIAL
         ' This is the first guess of the footpoint latitude in degrees. Each following line
         ' re-evaluates the arc series at the previous guess. There are exactly seven passes and no
         ' convergence test.
-        V5005x = V4000y / 0.9996 * 1 / V1357
-        V6006x = (V4000y / 0.9996 + V1358 * Sin(2 * RADIANOS(V5005x)) - V1109 * Sin(4 * RADIANOS(V5005x)) + V1110 * Sin(6 * RADIANOS(V5005x)) - V1113 * Sin(8 * RADIANOS(V5005x)) + V1119 * Sin(10 * RADIANOS(V5005x))) / V1357
-        V6007x = (V4000y / 0.9996 + V1358 * Sin(2 * RADIANOS(V6006x)) - V1109 * Sin(4 * RADIANOS(V6006x)) + V1110 * Sin(6 * RADIANOS(V6006x)) - V1113 * Sin(8 * RADIANOS(V6006x)) + V1119 * Sin(10 * RADIANOS(V6006x))) / V1357
-        V6008x = (V4000y / 0.9996 + V1358 * Sin(2 * RADIANOS(V6007x)) - V1109 * Sin(4 * RADIANOS(V6007x)) + V1110 * Sin(6 * RADIANOS(V6007x)) - V1113 * Sin(8 * RADIANOS(V6007x)) + V1119 * Sin(10 * RADIANOS(V6007x))) / V1357
-        V6009x = (V4000y / 0.9996 + V1358 * Sin(2 * RADIANOS(V6008x)) - V1109 * Sin(4 * RADIANOS(V6008x)) + V1110 * Sin(6 * RADIANOS(V6008x)) - V1113 * Sin(8 * RADIANOS(V6008x)) + V1119 * Sin(10 * RADIANOS(V6008x))) / V1357
-        V6010x = (V4000y / 0.9996 + V1358 * Sin(2 * RADIANOS(V6009x)) - V1109 * Sin(4 * RADIANOS(V6009x)) + V1110 * Sin(6 * RADIANOS(V6009x)) - V1113 * Sin(8 * RADIANOS(V6009x)) + V1119 * Sin(10 * RADIANOS(V6009x))) / V1357
-        V6011x = (V4000y / 0.9996 + V1358 * Sin(2 * RADIANOS(V6010x)) - V1109 * Sin(4 * RADIANOS(V6010x)) + V1110 * Sin(6 * RADIANOS(V6010x)) - V1113 * Sin(8 * RADIANOS(V6010x)) + V1119 * Sin(10 * RADIANOS(V6010x))) / V1357
-        V1758x = (V4000y / 0.9996 + V1358 * Sin(2 * RADIANOS(V6011x)) - V1109 * Sin(4 * RADIANOS(V6011x)) + V1110 * Sin(6 * RADIANOS(V6011x)) - V1113 * Sin(8 * RADIANOS(V6011x)) + V1119 * Sin(10 * RADIANOS(V6011x))) / V1357
+        V5005x = V4000y / Kº * 1 / V1357
+        V6006x = (V4000y / Kº + V1358 * Sin(2 * RADIANOS(V5005x)) - V1109 * Sin(4 * RADIANOS(V5005x)) + V1110 * Sin(6 * RADIANOS(V5005x)) - V1113 * Sin(8 * RADIANOS(V5005x)) + V1119 * Sin(10 * RADIANOS(V5005x))) / V1357
+        V6007x = (V4000y / Kº + V1358 * Sin(2 * RADIANOS(V6006x)) - V1109 * Sin(4 * RADIANOS(V6006x)) + V1110 * Sin(6 * RADIANOS(V6006x)) - V1113 * Sin(8 * RADIANOS(V6006x)) + V1119 * Sin(10 * RADIANOS(V6006x))) / V1357
+        V6008x = (V4000y / Kº + V1358 * Sin(2 * RADIANOS(V6007x)) - V1109 * Sin(4 * RADIANOS(V6007x)) + V1110 * Sin(6 * RADIANOS(V6007x)) - V1113 * Sin(8 * RADIANOS(V6007x)) + V1119 * Sin(10 * RADIANOS(V6007x))) / V1357
+        V6009x = (V4000y / Kº + V1358 * Sin(2 * RADIANOS(V6008x)) - V1109 * Sin(4 * RADIANOS(V6008x)) + V1110 * Sin(6 * RADIANOS(V6008x)) - V1113 * Sin(8 * RADIANOS(V6008x)) + V1119 * Sin(10 * RADIANOS(V6008x))) / V1357
+        V6010x = (V4000y / Kº + V1358 * Sin(2 * RADIANOS(V6009x)) - V1109 * Sin(4 * RADIANOS(V6009x)) + V1110 * Sin(6 * RADIANOS(V6009x)) - V1113 * Sin(8 * RADIANOS(V6009x)) + V1119 * Sin(10 * RADIANOS(V6009x))) / V1357
+        V6011x = (V4000y / Kº + V1358 * Sin(2 * RADIANOS(V6010x)) - V1109 * Sin(4 * RADIANOS(V6010x)) + V1110 * Sin(6 * RADIANOS(V6010x)) - V1113 * Sin(8 * RADIANOS(V6010x)) + V1119 * Sin(10 * RADIANOS(V6010x))) / V1357
+        V1758x = (V4000y / Kº + V1358 * Sin(2 * RADIANOS(V6011x)) - V1109 * Sin(4 * RADIANOS(V6011x)) + V1110 * Sin(6 * RADIANOS(V6011x)) - V1113 * Sin(8 * RADIANOS(V6011x)) + V1119 * Sin(10 * RADIANOS(V6011x))) / V1357
         ' This is the prime-vertical radius of curvature at the footpoint latitude.
         V1844 = D2 / Sqrt(1 - D47 ^ 2 * (Sin(RADIANOS(V1758x))) ^ 2)
         ' Dividing by sin(1") turns radian results into arc seconds. The terms from here on are
@@ -107,7 +107,7 @@ Partial Public Class FormMEMORIAL
         V3937 = 1 / (Cos(V1837) * 120 * V1844 ^ 5 * V1909) * (5 + (28 * Tan(V1837) ^ 2) + (24 * Tan(V1837) ^ 4) + (6 * V1116 ^ 2 * Cos(V1837) ^ 2) + (8 * V1116 ^ 2 * Sin(V1837) ^ 2)) * 1.0020024022417931E+30
         V3811 = V3937 * V0909 ^ 5
         V3810 = V3838 - V3857 + V3811
-        V4101x = (Tan(V1837) / V1844 / V1909) * 1000000 / 0.9996
+        V4101x = (Tan(V1837) / V1844 / V1909) * 1000000 / Kº
         V4100x = V4101x * V0909
         V4104x = (Tan(V1837) / (3 * V1844 ^ 3 * V1909)) * (1 + (Tan(V1837) ^ 2) - (V1116 ^ 2 * Cos(V1837) ^ 2) - (2 * V1116 ^ 4 * Cos(V1837) ^ 4)) * 1.0E+18 / 0.9988004799360002
         V4103x = V4104x * V0909 ^ 3
@@ -148,7 +148,7 @@ Partial Public Class FormMEMORIAL
     '*************************************************************
     Private Sub CALCULA_FATOR_ESCALAX()
         '*************************************************************
-        PI = 3.14159265358979
+        PI = XPi
         '*************************************************************
         Dim IA As Double, DaTEMP As Double, DgTEMP As Double
         Dim VB As Double, VC As Double, VD As Double, VE As Double, VF As Double, VG As Double, VI As Double, VJ As Double, VK As Double
@@ -191,7 +191,7 @@ Partial Public Class FormMEMORIAL
         '*************************************************************
         VB = 10000000
         VC = 500000
-        VD = 0.9996
+        VD = Kº
         ' VE is f/(2 - f). For f = 1/298.25 this is about 0.00168.
         VE = (2 / DaTEMP - 1) ^ (-1)
         VF = 1 + (3 * VE * (-1 + (1.75 * VE * (1 - VE / 0.79))))
@@ -332,7 +332,7 @@ Partial Public Class FormMEMORIAL
         Dim VFs As Double
         ' This is a spherical approximation of the point scale factor, with k0 = 0.9996 on the
         ' central meridian.
-        VFs = 0.9996 / Sqrt(1 - (Cos(RADIANOS(VLATITUDEGRAUS)) * Sin(RADIANOS(VLONGITUDEGRAUS - VMeridianoCentral))) ^ 2)
+        VFs = Kº / Sqrt(1 - (Cos(RADIANOS(VLATITUDEGRAUS)) * Sin(RADIANOS(VLONGITUDEGRAUS - VMeridianoCentral))) ^ 2)
         '****************************************
         'CONVERGENCIA*MERIDIANA******************
         '*

@@ -27,7 +27,7 @@ Partial Public Class FormMEMORIAL
         Dim G As Integer, M As Integer, S As Double
         Dim VLA1 As String, VLO1 As String
 
-        PI = 3.14159265358979
+        PI = XPi
 
         X = Val(Me.VUTMX)
         ' Rounds to NCDC decimals before the conversion. Val reads only a period as the decimal
@@ -64,7 +64,7 @@ Partial Public Class FormMEMORIAL
         CMC = 0
 
         'Fator de escala na crista meridiana central
-        K0 = 0.9996
+        K0 = Kº
 
         PHI1 = (1 - Sqrt(1 - (EXCENTRIa * EXCENTRIa))) / (1 + Sqrt(1 - (EXCENTRIa * EXCENTRIa)))
 
