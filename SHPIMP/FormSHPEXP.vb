@@ -44,7 +44,7 @@ Partial Public Class FormSHPEXP
         Me.Close()
     End Sub
 
-    Private Sub CMDEXP_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMDEXP.Click
+    Private Sub CMDEXP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMDEXP.Click
         ITIPO = 2
         K_IESREG = Registry.CurrentUser.OpenSubKey(IESREG, RegistryKeyPermissionCheck.ReadWriteSubTree)
         K_IESREG.SetValue("FLGSHP", 1)
