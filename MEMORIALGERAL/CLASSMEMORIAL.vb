@@ -16,7 +16,7 @@ Public Class ClassMEMORIAL
     End Sub
 
     <CommandMethod("MEMORIALGERAL")> _
-    Public Sub NewCmd1()
+    Public Sub CMDMEMORIALGERAL()
 
         Dim FORMPRINCIPAL As New FormMEMORIAL
         ' ShowModalDialog parents the form to AutoCAD's main window and blocks this command until

@@ -26,7 +26,7 @@ Public Class ClassMEMORIAL
     ''' Typing MEMORIALINCRA at the command line runs this, building a new form each time.
     ''' </summary>
     <Autodesk.AutoCAD.Runtime.CommandMethod("MEMORIALINCRA")> _
-    Public Sub NewCmd1()
+    Public Sub CMDMEMORIALINCRA()
 
         Dim Ofrm As FormMEMORIAL
 

@@ -10,7 +10,7 @@ Public Class MEMORIALGERALTests
     End Sub
 
     Private Shared Function Command() As Action
-        Return Sub() Call New ClassMEMORIAL().NewCmd1()
+        Return Sub() Call New ClassMEMORIAL().CMDMEMORIALGERAL()
     End Function
 
     Private Shared Function Stored(ByVal name As String) As Object

@@ -16,7 +16,7 @@ Public Class ClassMEMORIAL
     ''' This is the name typed at the AutoCAD command prompt.
     ''' </summary>
     <CommandMethod("MEMORIALGERAL")> _
-    Public Sub NewCmd1()
+    Public Sub CMDMEMORIALGERAL()
         Dim MyForm As New FormMEMORIAL
         ' AutoCAD's own modal call parents the form to the drawing window and blocks until it
         ' closes; a closed modal form still holds its window resources until disposed.
