@@ -68,7 +68,7 @@ Partial Public Class FormSHPEXP
 
     Public Sub ReadShape()
         Dim FIN, LLIN, LLLIN, xNOME, XFIELDVAL As String
-        Dim ShpSHein As New ArcShapeFileDLL.ShapeFiles
+        Dim ShpEntrada As New ArcShapeFileDLL.ShapeFiles
         K_IESREG = Registry.CurrentUser.OpenSubKey(IESREG, RegistryKeyPermissionCheck.ReadWriteSubTree)
         LLIN = K_IESREG.GetValue("ARQSHP", "").ToString
         OpenFileDialog1.CheckFileExists = True
@@ -98,10 +98,10 @@ Partial Public Class FormSHPEXP
         Try
 
             Dim XNOR As String
-            Dim XLON, XLAT, XHEI, XXPART As String
+            Dim XLON, XLAT, XHEI As String
             Dim RECNO As Integer
 
-            With ShpSHein
+            With ShpEntrada
                 ' -1 is True, so each MoveNext loads that record's fields and parts for the loop
                 ' below.
                 .ReadDataOnMove = -1
@@ -123,28 +123,27 @@ Partial Public Class FormSHPEXP
 
                     Dim ipt As Integer
                     For ipt = 1 To .Parts.Count
-                        Dim linha As Integer
-                        Dim XIF As Integer
-                        Dim qucol As Integer
+                        Dim IPRIMEIRO As Integer
+                        Dim IULTIMO As Integer
+                        Dim IVERTICE As Integer
                         ' Begins and Ends are inclusive vertex indexes for this part.
-                        linha = .Parts(ipt).Begins
-                        XIF = .Parts(ipt).Ends
-                        For qucol = linha To XIF
-                            XLON = .Vertices(qucol).X_Cord.ToString
-                            XLAT = .Vertices(qucol).Y_Cord.ToString
-                            XHEI = .Vertices(qucol).Z_Cord.ToString
-                            If Not IsDBNull(.Vertices(qucol).PartNo) Then
-                                XNOR = .Vertices(qucol).PartNo.ToString("00")
+                        IPRIMEIRO = .Parts(ipt).Begins
+                        IULTIMO = .Parts(ipt).Ends
+                        For IVERTICE = IPRIMEIRO To IULTIMO
+                            XLON = .Vertices(IVERTICE).X_Cord.ToString
+                            XLAT = .Vertices(IVERTICE).Y_Cord.ToString
+                            XHEI = .Vertices(IVERTICE).Z_Cord.ToString
+                            If Not IsDBNull(.Vertices(IVERTICE).PartNo) Then
+                                XNOR = .Vertices(IVERTICE).PartNo.ToString("00")
                             Else
                                 XNOR = "00"
                             End If
-                            XXPART = XNOR
-                            PrintLine(1, "*** " & qucol.ToString("00000") & ", " & XLON & ", " & XLAT & ", " & XHEI & ", " & XXPART)
+                            PrintLine(1, "*** " & IVERTICE.ToString("00000") & ", " & XLON & ", " & XLAT & ", " & XHEI & ", " & XNOR)
                             ' The argument order is latitude then longitude, so Y_Cord comes first.
                             ' The results come back through XUTMX and XUTMY, which must be used before
                             ' the next call.
-                            CALCULA_UTM(.Vertices(qucol).Y_Cord, .Vertices(qucol).X_Cord)
-                            PrintLine(2, qucol.ToString("00000") & "....." & XUTMX & XUTMY & "   " & XXPART)
+                            CALCULA_UTM(.Vertices(IVERTICE).Y_Cord, .Vertices(IVERTICE).X_Cord)
+                            PrintLine(2, IVERTICE.ToString("00000") & "....." & XUTMX & XUTMY & "   " & XNOR)
                         Next
                     Next
 
@@ -156,7 +155,7 @@ Partial Public Class FormSHPEXP
             FileClose(1)
             FileClose(2)
         End Try
-        MsgBox(LLLIN & vbNewLine & "ABERTO COM => " & ShpSHein.RecordCount & " REGISTROS")
+        MsgBox(LLLIN & vbNewLine & "ABERTO COM => " & ShpEntrada.RecordCount & " REGISTROS")
     End Sub
 
     Public Sub CreateShapes()
@@ -167,15 +166,15 @@ Partial Public Class FormSHPEXP
         K_IESREG.Close()
         Dim XSHP As String = Mid(LLIN, 1, Len(LLIN) - 4) & ".SHP"
 
-        Dim Bestellung As String
+        Dim XLINHA As String
         Dim Field As ArcShapeFileDLL.ShapeField
         Dim Vertice As ArcShapeFileDLL.Vertice
         Dim XID As String
         Dim X, Y As Double
 
         FileOpen(3, LLIN, OpenMode.Input)
-        Dim Sha As New ArcShapeFileDLL.ShapeFiles
-        With Sha
+        Dim ShpSaida As New ArcShapeFileDLL.ShapeFiles
+        With ShpSaida
             ' Every point read from the file becomes a vertex of one polyline.
             .OpenShape(XSHP, 1, ArcShapeFileDLL.ShapeFiles.eShapeType.PolyLine)
             '
@@ -194,15 +193,15 @@ Partial Public Class FormSHPEXP
             '
             ' Lê os dados do arquivo de texto ..
             Do While Not EOF(3)
-                Bestellung = LineInput(3)
+                XLINHA = LineInput(3)
                 ' The "* REGISTRO" lines that an import writes between records hold no point.
-                If Mid(Bestellung, 1, 1) = "*" Then Continue Do
+                If Mid(XLINHA, 1, 1) = "*" Then Continue Do
                 '
                 ' Separação de Campos (ID_PONTO, X, Y). Val reads the "." decimal mark that the
                 ' points file is written with, whatever the culture.
-                XID = Mid(Bestellung, 1, 10)
-                X = Val(Mid(Bestellung, 11, 20))
-                Y = Val(Mid(Bestellung, 31, 20))
+                XID = Mid(XLINHA, 1, 10)
+                X = Val(Mid(XLINHA, 11, 20))
+                Y = Val(Mid(XLINHA, 31, 20))
                 '
                 ' Adiciona um vertice (X,Y).
                 Vertice = .Vertices.AddVertice(X, Y)
@@ -226,7 +225,7 @@ Partial Public Class FormSHPEXP
         Dim VN10, VE11 As Double
         Dim SEMIA, SEMIB, A, C, E, E2, P2, LONX, LATY As Double
         Dim C2, L0, N, N2, J As Double
-        Dim U5, U6, ZONA, XLF, XLC, XV, XI, XCC, XCLAMDA, XM As Double
+        Dim U5, U6, XLF, XLC, XV, XI, XCC, XCLAMDA, XM As Double
         If TIPOMAPA = 0 Then
             SEMIA = 6378160
             SEMIB = 6356774.71919531
@@ -245,8 +244,6 @@ Partial Public Class FormSHPEXP
             SEMIB = 6356752.31
         End If
 
-        XLON = XLON
-        XLAT = XLAT
         ' First eccentricity, followed by the second eccentricity on the next line.
         E = Math.Sqrt((Math.Pow(SEMIA, 2) - Math.Pow(SEMIB, 2))) / SEMIA
         E2 = Math.Sqrt((Math.Pow(SEMIA, 2) - Math.Pow(SEMIB, 2))) / SEMIB
@@ -289,7 +286,6 @@ Partial Public Class FormSHPEXP
         ' northing of the southern UTM zones.
         NORTE = XLC + 10000000
         ESTE = XLF
-        ZONA = ZONE
 
         ' The decimal comma is turned into a dot and each value is padded to 20 characters. With
         ' the 10-character prefix written in ReadShape, X falls in columns 11-30 and Y in columns
