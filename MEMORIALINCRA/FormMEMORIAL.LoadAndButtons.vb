@@ -272,8 +272,6 @@ Partial Public Class FormMEMORIAL
     ''' </summary>
     Private Sub CRTFTXT2()
 
-        Dim XCAMTXT As String = XARQTXT
-        Dim XCAMRTF As String = XARQRTF
         Dim rtBox As System.Windows.Forms.RichTextBox
         rtBox = New System.Windows.Forms.RichTextBox()
 
@@ -282,13 +280,13 @@ Partial Public Class FormMEMORIAL
 
         ' Open the given file as a RichTextBox object
 
-        rtBox.LoadFile(XCAMRTF, RichTextBoxStreamType.RichText)
+        rtBox.LoadFile(XARQRTF, RichTextBoxStreamType.RichText)
         ' Replace acts on the builder after the append. RichTextBox.Text ends lines with LF only,
         ' and this turns each LF into CRLF in the text file.
         sBuild.Append(rtBox.Text).Replace(vbLf, vbCrLf)
 
         Try
-            Dim objWriter As New IO.StreamWriter(XCAMTXT)
+            Dim objWriter As New IO.StreamWriter(XARQTXT)
             objWriter.Write(sBuild.ToString())
             objWriter.Close()
             sBuild = Nothing
@@ -319,11 +317,11 @@ Partial Public Class FormMEMORIAL
         Call GR_VAR_REGX()
         K_MEMREG = Registry.CurrentUser.OpenSubKey(MEMREG, RegistryKeyPermissionCheck.ReadWriteSubTree)
 
-        Dim largs As String()
+        Dim lnomes As String()
         Dim lvalue As String
 
-        largs = K_MEMREG.GetValueNames()
-        For Each lvalue In largs
+        lnomes = K_MEMREG.GetValueNames()
+        For Each lvalue In lnomes
             If Mid(lvalue, 1, 3) = "YHH" Then
                 K_MEMREG.DeleteValue(lvalue)
             End If
